@@ -176,7 +176,7 @@ Partial Public Class FormNumber
             IsUseCov = False
         End Try
         '初始化好相关数据
-        ApplicationDirectoryName = My.Computer.FileSystem.GetFileInfo(Application.ExecutablePath).DirectoryName & "\Calculator\"
+        ApplicationDirectoryName = My.Application.Info.DirectoryPath & "\Calculator\"
         LoadInformation(False)
         ' Slot 0 of both Math1 and PluralRunData holds "ans", so both arrays must already have at
         ' least one slot here.
@@ -285,7 +285,7 @@ Partial Public Class FormNumber
     End Function
 
 #Region "单行复数运算"
-    Public Sub RichTextBox_express_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Public Sub RichTextBox_express_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles RichTextBox_express.KeyDown
         If e.KeyValue = Keys.Enter Then
             If RichTextBox_express.Lines.Count = 0 Then Exit Sub
             ' Only the last line of the box is run, lowercased and with all spaces and tabs
@@ -578,7 +578,7 @@ Partial Public Class FormNumber
     Private Function replacePi(ByVal temp As System.Text.RegularExpressions.Match) As String
         Return "3.14159265358979"
     End Function
-    Private Sub 粘贴ToolStripMenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 粘贴ToolStripMenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 粘贴ToolStripMenuItem12.Click
         Paste_Rixh(Me.RichTextBox_express, Clipboard.GetText, True)
     End Sub
     ''' <summary>
@@ -668,19 +668,19 @@ Partial Public Class FormNumber
         End Try
         objTo.Focus()
     End Sub
-    Private Sub 复制ToolStripMenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 复制ToolStripMenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 复制ToolStripMenuItem12.Click
         RichTextBox_express.Copy()
     End Sub
-    Private Sub 剪切ToolStripMenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 剪切ToolStripMenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 剪切ToolStripMenuItem12.Click
         RichTextBox_express.Cut()
     End Sub
-    Private Sub 全选ToolStripMenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 全选ToolStripMenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 全选ToolStripMenuItem12.Click
         RichTextBox_express.SelectAll()
     End Sub
-    Private Sub 清空ToolStripMenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 清空ToolStripMenuItem12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 清空ToolStripMenuItem12.Click
         RichTextBox_express.Clear()
     End Sub
-    Private Sub RichTextBox_express_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RichTextBox_express_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RichTextBox_express.TextChanged
         ' The arrow label follows the end of the text but never rises above 40.
         Label_Jiantou.Top = RichTextBox_express.GetPositionFromCharIndex(RichTextBox_express.TextLength).Y + ArrowTop
         If Label_Jiantou.Top < 40 Then Label_Jiantou.Top = 40
@@ -691,7 +691,7 @@ Partial Public Class FormNumber
     End Sub
 #End Region
 
-    Private Sub RichTextBox_math1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RichTextBox_math1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RichTextBox_math1.TextChanged
         Label_Jiantou.Top = RichTextBox_math1.GetPositionFromCharIndex(RichTextBox_math1.TextLength).Y + ArrowTop
         If Label_Jiantou.Top < 40 Then Label_Jiantou.Top = 40
         Me.ListBox1.Hide()
@@ -699,13 +699,13 @@ Partial Public Class FormNumber
         PopIsTrue = False
     End Sub
 
-    Private Sub ToolStripMenuItem9_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItem9_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem9.Click
         FormFind.Text = "查找"
         FormFind.findTxe = RichTextBox_math1.SelectedText
         FormFind.rich = RichTextBox_math1
         FormFind.Show()
     End Sub
-    Private Sub ToolStripMenuItem10_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItem10_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem10.Click
         Dim k As String = StrConvSK(RichTextBox_math1.SelectedText.ToLower())
         ' FunctinoNameVar is a "|"-delimited list. A selection found in it gets function-specific
         ' help; anything else opens the general matrix page.

@@ -534,7 +534,7 @@ Partial Public Class FormNumber
     End Sub
 
 
-    Private Sub WolframToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub WolframToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WolframToolStripMenuItem.Click, MathWorldToolStripMenuItem.Click
         Try
             ' Any failure to open the site is swallowed, so the menu item then does nothing.
             Process.Start("http://mathworld.wolfram.com/")
@@ -707,7 +707,7 @@ Partial Public Class FormNumber
 
     End Sub
 
-    Private Sub 关于本程序ToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub 关于本程序ToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles 关于本程序ToolStripMenuItem.Click, 关于本程序ToolStripMenuItem1.Click
         FormDescription.Show()
     End Sub
 End Class

@@ -17,7 +17,7 @@ Partial Public Class FormNumber
         If IsClose Then
             content &= "Width:" & Me.Width.ToString & vbCrLf '软件宽度
             content &= "Height:" & Me.Height.ToString & vbCrLf '软件高度
-            If My.Computer.FileSystem.DirectoryExists("Calculator") = False Then My.Computer.FileSystem.CreateDirectory("Calculator")
+            If My.Computer.FileSystem.DirectoryExists(filedir) = False Then My.Computer.FileSystem.CreateDirectory(filedir)
             content &= "FontFamily:" & RichTextBox_math1.Font.FontFamily.Name & vbCrLf
             content &= "FontSize:" & RichTextBox_math1.Font.Size.ToString() & vbCrLf
             If RichTextBox_math1.Font.Bold Then content &= "FontBold:1" & vbCrLf
@@ -194,8 +194,7 @@ Partial Public Class FormNumber
                             ' History lives in a Calculator folder beside the executable, not
                             ' under ApplicationDirectoryName. A non-empty History is what the save
                             ' path stores as History:1.
-                            History = Application.ExecutablePath
-                            History = My.Computer.FileSystem.GetFileInfo(History).DirectoryName & "\Calculator\"
+                            History = ApplicationDirectoryName
                             If My.Computer.FileSystem.DirectoryExists(History) = False Then My.Computer.FileSystem.CreateDirectory(History)
                             History &= "History"
                             HistoryPlural = History & "Plural.sk"

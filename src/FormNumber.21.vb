@@ -663,7 +663,7 @@ Partial Public Class FormNumber
     End Sub
 
     '删除全部变量
-    Private Sub 清空全部变量ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 清空全部变量ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 清空全部变量ToolStripMenuItem1.Click
         ' Only the name row and one column remain. Listing starts at column 1, so column 0 is
         ' never shown.
         ReDim SymsMath(1, 0)
@@ -677,7 +677,7 @@ Partial Public Class FormNumber
         DispContant("变量全部清除" & vbCrLf)
     End Sub
     '显示全部数学符号
-    Private Sub 显示全部变量ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 显示全部变量ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 显示全部变量ToolStripMenuItem.Click
         IsDispConstant = True
         Dim i, index As Integer
         Dim re As Boolean
@@ -744,13 +744,13 @@ Partial Public Class FormNumber
         IsHighlightF = re
     End Sub
     '导出全部数据函数
-    Private Sub 导出ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 导出ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 导出ToolStripMenuItem.Click
         Dim Arry As String() = New String() {"all"}
         SaveData(Arry)
         RichTextBox_math1.AppendText(vbCrLf)
     End Sub
     '删除复数变量
-    Private Sub 清空变量ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 清空变量ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 清空变量ToolStripMenuItem.Click
         ' The "ans" entry always survives. It is zeroed when it is the only entry; otherwise the
         ' array is rebuilt with a new "ans".
         If PluralRunData.Length <> 1 Then
@@ -767,7 +767,7 @@ Partial Public Class FormNumber
         PopIsTrue = False
     End Sub
     '显示全部复数变量
-    Private Sub 显示全部变量ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 显示全部变量ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 显示全部变量ToolStripMenuItem1.Click
         ' Entries are listed from last to first. A zero real part shows only the imaginary part,
         ' and a negative imaginary part is shown as " - |Imag|i". pi, e and i are appended as
         ' fixed text.
@@ -806,7 +806,7 @@ Partial Public Class FormNumber
         PopIsTrue = False
     End Sub
     '复数变量数据导出
-    Private Sub 导出ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 导出ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 导出ToolStripMenuItem1.Click
         Dim Arry As String() = New String() {"plural"}
         SaveData(Arry)
         RichTextBox_express.AppendText(vbCrLf)

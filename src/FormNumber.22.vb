@@ -77,7 +77,7 @@ Partial Public Class FormNumber
     ''' <summary>
     ''' Selection and target box are set before Show so the find window opens on them.
     ''' </summary>
-    Private Sub ToolStripMenuItem11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItem11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem11.Click
         FormFind.findTxe = Me.RichTextBox_express.SelectedText
         FormFind.rich = Me.RichTextBox_express
         FormFind.Show()
@@ -463,7 +463,7 @@ Partial Public Class FormNumber
         End If
     End Sub
 
-    Private Sub ToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
         Dim p As String = ApplicationDirectoryName & "help.chm"
         If My.Computer.FileSystem.FileExists(p) Then
             Dim topicStr As String
@@ -481,7 +481,7 @@ Partial Public Class FormNumber
         End If
     End Sub
 
-    Private Sub 添加ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 添加ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 添加ToolStripMenuItem.Click
         Dim dlg As OpenFileDialog = New OpenFileDialog() '提供一个通用对话框
         If (dlg.ShowDialog() = DialogResult.OK) Then
             Dim r As Int16 = AddPlugin(dlg.FileName)

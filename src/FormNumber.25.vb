@@ -272,21 +272,21 @@ Partial Public Class FormNumber
         End If
     End Sub
 
-    Private Sub ContextMenuStrip13_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub ContextMenuStrip13_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles ContextMenuStrip13.Opening
         ListBox2.Hide()
     End Sub
 
-    Private Sub ContextMenuStrip11_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs)
+    Private Sub ContextMenuStrip11_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles ContextMenuStrip11.Opening
         ListBox1.Hide()
     End Sub
 
-    Private Sub RichTextBox_express_VScroll(sender As Object, e As EventArgs)
+    Private Sub RichTextBox_express_VScroll(sender As Object, e As EventArgs) Handles RichTextBox_express.VScroll
         ' The arrow label follows the last line of text but never rises above y = 40.
         Label_Jiantou.Top = RichTextBox_express.GetPositionFromCharIndex(RichTextBox_express.TextLength).Y + ArrowTop
         If Label_Jiantou.Top < 40 Then Label_Jiantou.Top = 40
     End Sub
 
-    Private Sub RichTextBox_math1_VScroll(sender As Object, e As EventArgs)
+    Private Sub RichTextBox_math1_VScroll(sender As Object, e As EventArgs) Handles RichTextBox_math1.VScroll
         Label_Jiantou.Top = RichTextBox_math1.GetPositionFromCharIndex(RichTextBox_math1.TextLength).Y + ArrowTop
         If Label_Jiantou.Top < 40 Then Label_Jiantou.Top = 40
     End Sub

@@ -99,7 +99,7 @@ Partial Public Class FormNumber
         End If
     End Sub
 
-    Private Sub ToolStripMenuItem15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItem15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem15.Click
         '创建对象
         Dim OPF As New OpenFileDialog
         OPF.Filter = "*.txt|*.txt|*.*|*.*"
@@ -108,7 +108,7 @@ Partial Public Class FormNumber
         End If
     End Sub
 
-    Private Sub ToolStripMenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem4.Click
         '创建对象
         Dim OPF As New OpenFileDialog
         OPF.Filter = "*.txt|*.txt|*.*|*.*"
@@ -163,7 +163,7 @@ Partial Public Class FormNumber
     End Function
 
 
-    Private Sub ToolStripMenuItem18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItem18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem19.Click
 
         Dim OPF As New SaveFileDialog '创建保存文件的对象
         OPF.Filter = "*.rtf|*.rtf|*.txt|*.txt|*.html|*.html"
@@ -269,7 +269,7 @@ Partial Public Class FormNumber
         Return "<F=" & color & """>" & temp.Value & "</FONT>"
     End Function
 
-    Private Sub ToolStripMenuItem19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItem19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem18.Click
         Dim OPF As New OpenFileDialog '创建保存文件的对象
         OPF.Filter = "*.txt;*.rtf;*.html;*.htm|*.txt;*.rtf;*.html;*.htm|*.*|*.*"
         Dim filename As String
@@ -481,7 +481,7 @@ Partial Public Class FormNumber
         显示矩阵(TempResult, ColLength, temp)
     End Sub
 
-    Private Sub Button_Matrix_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)            '在此编写脚本
+    Private Sub Button_Matrix_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Matrix.Click            '在此编写脚本
         Me.Button_Matrix.Enabled = False
         Me.Button_Express.Enabled = True
 

@@ -146,7 +146,7 @@ Partial Public Class FormNumber
         Me.Math1(id).SetK(Math1)
         显示矩阵(Math1, 1, id)
     End Sub
-    Private Sub RichTextBox_math1_LinkClicked(sender As Object, e As System.Windows.Forms.LinkClickedEventArgs)
+    Private Sub RichTextBox_math1_LinkClicked(sender As Object, e As System.Windows.Forms.LinkClickedEventArgs) Handles RichTextBox_math1.LinkClicked, RichTextBox_express.LinkClicked
         System.Diagnostics.Process.Start(e.LinkText)
     End Sub
     Public Sub QuaternionsRun(ByVal obj1 As String, ByVal obj2 As String, ByVal name_ As String, ByRef Type_ As UShort)

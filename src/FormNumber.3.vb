@@ -613,10 +613,9 @@ Partial Public Class FormNumber
         Return code
     End Function
     Private Sub GetPiOrE(ByVal n As String, ByVal Filename As String, ByVal name_ As String)
-        Dim tt As String = Application.ExecutablePath
-        Dim ti As Int32 = InStrRev(tt, "\")
         ' The file is looked up as Calculator\<Filename>.s beside the executable.
-        tt = Mid(tt, 1, ti) + "Calculator\" + Filename + ".s"
+        Dim tt As String = ApplicationDirectoryName + Filename + ".s"
+        Dim ti As Int32
         If My.Computer.FileSystem.FileExists(tt) = False Then DispContant(Filename & "文件数据丢失") : Return
         tt = My.Computer.FileSystem.ReadAllText(tt)
         If n <> "" Then

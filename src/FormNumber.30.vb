@@ -556,8 +556,7 @@ Partial Public Class FormNumber
     ''' exists.
     ''' </summary>
     Public Function RunDefineFunctions(ByVal name_ As String, ByVal FunctionName As String, ByVal var() As String) As Boolean
-        Dim Path_ As String = Application.ExecutablePath
-        Path_ = My.Computer.FileSystem.GetFileInfo(Path_).DirectoryName & "\Calculator\DefineFunction\"
+        Dim Path_ As String = ApplicationDirectoryName & "DefineFunction\"
         Dim File_ As String = Path_ & "Matrix\" & FunctionName & ".txt"
         If My.Computer.FileSystem.FileExists(File_) Then
             Path_ = My.Computer.FileSystem.ReadAllText(File_, Encoding.Default).ToLower()

@@ -689,11 +689,11 @@ skip:
     End Sub
 
 
-    Private Sub RichTextBox_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RichTextBox_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles RichTextBox_math1.MouseLeave, RichTextBox_express.MouseLeave
         ' Leaving the box always resets to the default cursor, not to OldCursor.
         Me.Cursor = Cursors.Default
     End Sub
-    Private Sub RichTextBox_MouseMove(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RichTextBox_MouseMove(ByVal sender As Object, ByVal e As System.EventArgs) Handles RichTextBox_math1.MouseMove, RichTextBox_express.MouseMove
         Dim I_ As Integer
         If Cursors.SizeWE = Me.Cursor Then
             I_ = Cursor.Position.X - CursorPoint.X

@@ -1,7 +1,7 @@
 Partial Public Class FormNumber
     Inherits Form
 
-    Private Sub RichTextBox_MouseDown(sender As Object, e As MouseEventArgs)
+    Private Sub RichTextBox_MouseDown(sender As Object, e As MouseEventArgs) Handles RichTextBox_math1.MouseDown, RichTextBox_express.MouseDown
         If Cursor = Cursors.SizeAll Then
             Dim xPoint = sender.PointToClient(Cursor.Position) '获得鼠标相对于该控件的坐标点'
             ' Within 7 pixels of the right edge a press starts a width drag and records screen X;
@@ -16,7 +16,7 @@ Partial Public Class FormNumber
         End If
     End Sub
 
-    Private Sub RichTextBox_MouseUp(sender As Object, e As MouseEventArgs)
+    Private Sub RichTextBox_MouseUp(sender As Object, e As MouseEventArgs) Handles RichTextBox_math1.MouseUp, RichTextBox_express.MouseUp
         ' Going back to SizeAll lets the next press choose the direction again.
         If Cursor = Cursors.SizeNS Or Cursor = Cursors.SizeWE Then Cursor = Cursors.SizeAll
     End Sub

@@ -181,11 +181,11 @@ Partial Public Class FormNumber
         End If
     End Sub
 
-    Private Sub 导入ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 导入ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 导入ToolStripMenuItem.Click
         ImportData(New String(0) {}, True, "*.Stream;*.Txt|*.Stream;*.Txt")
     End Sub
 
-    Private Sub 导入ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub 导入ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 导入ToolStripMenuItem1.Click
         ImportData(New String(0) {}, False, "*.Stream;*.Txt|*.Stream;*.Txt")
     End Sub
 

@@ -198,8 +198,7 @@ Partial Public Class FormNumber
     Private Sub Helpommant(ByVal name_ As String, ByRef e As KeyEventArgs)
         '打开函数的帮助信息,自定义函数则显示其执行代码
         Dim s, PathVBNET As String
-        s = Application.ExecutablePath
-        PathVBNET = My.Computer.FileSystem.GetFileInfo(s).DirectoryName & "\Calculator\"
+        PathVBNET = ApplicationDirectoryName
         ' The name list is lowercased and searched with "|" on both sides, so name_ must already
         ' be lowercase and must match a whole entry.
         If FunctinoNameVar.ToLower.IndexOf("|" & name_ & "|") <> -1 Then

@@ -166,27 +166,27 @@ Partial Public Class FormNumber
         DispContant(name_ & ":变量已经清除")
     End Sub
 
-    Private Sub 粘贴ToolStripMenuItem10_Click(sender As Object, e As EventArgs)
+    Private Sub 粘贴ToolStripMenuItem10_Click(sender As Object, e As EventArgs) Handles 粘贴ToolStripMenuItem10.Click
         Paste_Rixh(RichTextBox_math1, Clipboard.GetText, True)
     End Sub
 
-    Private Sub 复制ToolStripMenuItem10_Click(sender As Object, e As EventArgs)
+    Private Sub 复制ToolStripMenuItem10_Click(sender As Object, e As EventArgs) Handles 复制ToolStripMenuItem10.Click
         RichTextBox_math1.Copy()
     End Sub
 
-    Private Sub 剪切ToolStripMenuItem10_Click(sender As Object, e As EventArgs)
+    Private Sub 剪切ToolStripMenuItem10_Click(sender As Object, e As EventArgs) Handles 剪切ToolStripMenuItem10.Click
         RichTextBox_math1.Cut()
     End Sub
 
-    Private Sub 清空ToolStripMenuItem10_Click(sender As Object, e As EventArgs)
+    Private Sub 清空ToolStripMenuItem10_Click(sender As Object, e As EventArgs) Handles 清空ToolStripMenuItem10.Click
         RichTextBox_math1.Clear()
     End Sub
 
-    Private Sub 全选ToolStripMenuItem10_Click(sender As Object, e As EventArgs)
+    Private Sub 全选ToolStripMenuItem10_Click(sender As Object, e As EventArgs) Handles 全选ToolStripMenuItem10.Click
         RichTextBox_math1.SelectAll()
     End Sub
 
-    Public Sub RichTextBox_math1_KeyDown(sender As Object, e As KeyEventArgs)
+    Public Sub RichTextBox_math1_KeyDown(sender As Object, e As KeyEventArgs) Handles RichTextBox_math1.KeyDown
 
         Dim Str1 As String
 

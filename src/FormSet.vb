@@ -198,9 +198,8 @@ Public Class FormSet
 
     Private Sub CheckBox_History_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox_History.CheckedChanged
         If CheckBox_History.Checked = True Then
-            Dim path As String = Application.ExecutablePath
             ' Logs go to a Calculator folder beside the executable, created on first use.
-            path = My.Computer.FileSystem.GetFileInfo(path).DirectoryName & "\Calculator\"
+            Dim path As String = FormNumber.ApplicationDirectoryName
             If My.Computer.FileSystem.DirectoryExists(path) = False Then
                 My.Computer.FileSystem.CreateDirectory(path)
             End If

@@ -1,0 +1,3 @@
+Public Class FormDescription
+    Inherits System.Windows.Forms.Form
+End Class

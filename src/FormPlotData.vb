@@ -1,0 +1,3 @@
+Public Class FormPlotData
+    Inherits System.Windows.Forms.Form
+End Class
