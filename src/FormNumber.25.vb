@@ -44,9 +44,11 @@ Partial Public Class FormNumber
                 If RichTextBox_obj.SelectionStart > 0 Then
                     s = Mid(RichTextBox_obj.Text, RichTextBox_obj.SelectionStart, 1)
                     If s = "(" Then
-                        ' The RTF is copied into the spare box so the line split and the
+                        ' The text is copied into the spare box so the line split and the
                         ' closing-parenthesis trial run without touching the text being edited.
-                        RichTextBox_HighlightFunction.Rtf = RichTextBox_obj.Rtf
+                        ' Only lines and offsets are read here, and an Rtf copy would change them
+                        ' under Mono (see README).
+                        RichTextBox_HighlightFunction.Text = RichTextBox_obj.Text
                         i = RichTextBox_HighlightFunction.GetLineFromCharIndex(RichTextBox_obj.SelectionStart)
                         If i < 0 Or i >= RichTextBox_HighlightFunction.Lines.Count Then
                             Exit Sub
