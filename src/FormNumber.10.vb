@@ -1018,6 +1018,8 @@ Partial Public Class FormNumber
                         DispContant("求解失败，请尝试用SolveEquationLSM或SolveEquationGauss2函数进行求解.")
                         Exit Sub
                     End If
+                    ' The solution has a row per column of the first matrix, as for solveequationlsm.
+                    L21 = CInt(m1.Length / L21)
                 ElseIf Symbol1 = "sub" Then
                     L21 = Math1(L2).m
                     If Not SubMatrix(m1, mm2, m2, CShort(L21)) Then
@@ -1393,6 +1395,8 @@ Partial Public Class FormNumber
                                 DispContant("计算失败")
                                 Exit Sub
                             End If
+                            ' One row per eigenvalue, as in eig(A).
+                            L21 = Math1(L31(0)).m
                         ElseIf Symbol1 = "bulid" Then '变尺寸
                             L21 = Bulid(m1, Math1(L31(0)).m, CInt(d11(1)), CInt(d11(2)), m2)
                             If L21 = 0 Then
