@@ -562,6 +562,7 @@ Partial Public Class FormNumber
     ''' </summary>
     Private Sub Pow1_Call(ByVal k(,) As Double, ByVal n As Integer, ByVal m As Integer, ByRef ret(,) As Double)
         If n <= 1 Then
+            ret = k
         ElseIf n Mod 2 = 1 Then
             Dim i, j As Integer
             Dim ret1(,) As Double

@@ -31,6 +31,7 @@ Public Class LinearAlgebraTests
         Run("la=[1,2;3,4]") : Run("lb=[0,1;1,0]") : Run("lc=[1,0;0,1;1,1]")
         Same({2, 1, 4, 3}, Run("mul(la,lb)"))
         Same({7, 10, 15, 22}, Run("pow(la,2)"))
+        Same({1, 2, 3, 4}, Run("pow(la,1)"))
         Same({0, 1, 0, 2, 1, 0, 2, 0, 0, 3, 0, 4, 3, 0, 4, 0}, Run("kron(la,lb)"))
         ' div is la·lb⁻¹, div2 la⁻¹·lb.
         Same({2, 1, 4, 3}, Run("div(la,lb)"))
