@@ -735,8 +735,8 @@ Partial Public Class FormNumber
         erro = 0
         N = a.Length / m - 1
         m = m - 1
-        For i = 0 To N
-            For j = 0 To m
+        For i = 0 To m
+            For j = 0 To N
                 erro = erro + (a(i, j) - b(i, j)) * (a(i, j) - b(i, j))
             Next j
         Next i

@@ -53,6 +53,8 @@ Public Class LinearAlgebraTests
         Same({1}, Run("rank(lms)"))
         Assert.Contains("函数执行出错", Run("cond2(lms)"))
         Assert.Contains("只有方阵才能求行列式", Run("det(lmr)"))
+        Run("lmz=[1,2,3;4,5,7]")
+        Same({1}, Run("norm(lmr,lmz)"))
     End Sub
 
     <Fact>
