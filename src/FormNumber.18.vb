@@ -63,8 +63,8 @@ Partial Public Class FormNumber
             For t1 = 0 To xm
                 For i = 0 To xn
                     ' erf is taken from Gamma(0.5, x²), as described in the original comment for
-                    ' this branch.
-                    y = Run_Function.Gamma(0.5, x(t1, i) * x(t1, i), isM)
+                    ' this branch, with the sign of x, since erf is odd.
+                    y = Math.Sign(x(t1, i)) * Run_Function.Gamma(0.5, x(t1, i) * x(t1, i), isM)
                     If Not isM Then
                         DispContant("执行函数gamma(" & a.ToString & "," & (x(t1, i) * x(t1, i)).ToString & "出错")
                         Exit Sub

@@ -685,23 +685,20 @@ Partial Public Class FormNumber
     End Sub
 
     Private Sub gammaln(ByVal arry(,) As Double, ByRef ret(,) As Double, ByVal m As Integer)
-        Dim i, j, n As Integer, c As Double, d As Double, Sunzhi As Double
+        Dim i, j, n As Integer, c As Double, Sunzhi As Double
         n = arry.Length \ m - 1
         m = m - 1
         ReDim ret(m, n)
         For i = 0 To m
             For j = 0 To n
                 c = arry(i, j)
-                d = CLng(c)
                 Sunzhi = 0
                 ' The argument is stepped down to at most 2 while logs are added. For example 5
-                ' adds ln4+ln3+ln2=ln24, and the remaining 2 becomes 1 before Gammln.
+                ' adds ln4+ln3+ln2=ln24, and Gammln gives ln Γ(2) = 0 for the remaining 2.
                 Do While c > 2
                     c = c - 1
-                    d = d - 1
-                    Sunzhi += Math.Log(d)
+                    Sunzhi += Math.Log(c)
                 Loop
-                If c > 1 Then c -= 1
                 Sunzhi = Sunzhi + Run_Function.Gammln(c)
                 ret(i, j) = Sunzhi
             Next
