@@ -10,7 +10,7 @@ Partial Public Class FormNumber
     ''' = -10 means no matrix command matched, and the tail then tries root search, integration,
     ''' plotting and finally 命令2补充.
     ''' </summary>
-    Private Sub 执行命令2(ByVal st As String, ByRef e As KeyEventArgs)
+    Friend Sub 执行命令2(ByVal st As String, ByRef e As KeyEventArgs)
         ' The whole line is lowered, arguments included, so "Det" and "det" are the same command
         ' below.
         st = StrConvSK(st).ToLower

@@ -93,7 +93,7 @@ Partial Public Class FormNumber
     ''' </summary>
     Public MatrixZeroIsOpen As Boolean = False  '矩阵计算器是否开启默认为0关闭
     Public LoadOrCloseTime As Integer = 1664  '加载动画调用次数
-    Private IsDispConstant As Boolean '是否在命令行输出常数计算结果
+    Friend IsDispConstant As Boolean '是否在命令行输出常数计算结果
     Private CodePath As String  '用户存储代码的文件路径(默认为桌面)
     ''' <summary>
     ''' VB array bounds give the upper index, not the count, so Math1(0) starts with exactly one

@@ -21,4 +21,14 @@ Public Module Console
         Application.DoEvents()
         Return box.Text.Substring(Math.Min(before, box.TextLength))
     End Function
+
+    ''' <summary>Types a line into the complex console, presses Enter and returns what it printed.</summary>
+    Public Function RunPlural(ByVal line As String) As String
+        Dim box As RichTextBox = Main.RichTextBox_express
+        Dim before As Integer = box.TextLength
+        box.AppendText(If(before = 0, "", vbLf) & line)
+        Main.RichTextBox_express_KeyDown(box, New KeyEventArgs(Keys.Enter))
+        Application.DoEvents()
+        Return box.Text.Substring(Math.Min(before, box.TextLength))
+    End Function
 End Module

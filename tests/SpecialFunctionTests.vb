@@ -43,12 +43,12 @@ Public Class SpecialFunctionTests
         Assert.Contains("[ 4.53367695027524 ]", Run("fdisp(0.95,4,6)"))
         Assert.Contains("[ 0.50000000000000 ]", Run("binomialdistribution(2,5,0.5)"))
         Assert.Contains("[ 0.52480000000000 ]", Run("betadistribution(0.4,2,3)"))
-        Run("spd=[2,4,4,4,5,5,7,9]")
+        Run("sdat=[2,4,4,4,5,5,7,9]")
         Run("spe=[1,2,3,4,5]")
-        Assert.Contains("[ 3.21251208176379    6.78748791823621 ]", Run("normalconfidenceinterval(spd,0.95)"))
-        Assert.Contains("[ 3.61409617565032    6.38590382434968 ]", Run("normalconfidenceinterval(spd,0.95,2)"))
-        Assert.Contains("[ 0.08966341194557    3.91033658805442 ]", Run("normalconfidenceinterval2(spd,spe,0.95,2,1.5)"))
-        Assert.Contains("[-0.45181161153396    4.45181161153396 ]", Run("normalconfidenceinterval2(spd,spe,0.95)"))
+        Assert.Contains("[ 3.21251208176379    6.78748791823621 ]", Run("normalconfidenceinterval(sdat,0.95)"))
+        Assert.Contains("[ 3.61409617565032    6.38590382434968 ]", Run("normalconfidenceinterval(sdat,0.95,2)"))
+        Assert.Contains("[ 0.08966341194557    3.91033658805442 ]", Run("normalconfidenceinterval2(sdat,spe,0.95,2,1.5)"))
+        Assert.Contains("[-0.45181161153396    4.45181161153396 ]", Run("normalconfidenceinterval2(sdat,spe,0.95)"))
     End Sub
 
     <Fact>
@@ -80,8 +80,8 @@ Public Class SpecialFunctionTests
         Assert.Contains("概率p值必须在[0,1]之间", Run("nordisp(1.5)"))
         Assert.Contains("数据有误", Run("inversegamma(1.5,2)"))
         Assert.Contains("当中计算有误", Run("inversebeta(2,3,1.5)"))
-        Run("spd=[2,4,4,4,5,5,7,9]")
-        Assert.Contains("计算出现非数字", Run("normalconfidenceinterval(spd,1.5)"))
+        Run("sdat=[2,4,4,4,5,5,7,9]")
+        Assert.Contains("计算出现非数字", Run("normalconfidenceinterval(sdat,1.5)"))
         Assert.Contains("计算出现非数字", Run("randhalton(5,1)"))
     End Sub
 
