@@ -23,7 +23,7 @@ Public Class FormFPlot
                 x = {New Matrix}
                 x(0).m = 1
                 x(0).SetK(Index)
-            Else
+            ElseIf x.Length > 1 Then
                 y = {x(1)}
                 x = {x(0)}
             End If
@@ -39,7 +39,10 @@ Public Class FormFPlot
             Pens(i) = New Pen(Color.FromArgb(Rans.Next(0, 255), Rans.Next(0, 255), Rans.Next(0, 255)), 2)
         Next
         Dim Axes As New FormPlot '只借用其刻度计算SetCoordinateObj
-        If Number Then
+        If x.Length = 0 Then
+            ' PlotSym given a matrix and no expression hands over no pairs; the picture stays
+            ' blank.
+        ElseIf Number Then
             Dim All(x.Length - 1) As Integer
             For i As Integer = 0 To x.Length - 1
                 All(i) = x.Length - 1 - i

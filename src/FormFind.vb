@@ -37,6 +37,8 @@ Public Class FormFind
             ' Find selects the match itself only on Windows; under Mono the selection stays.
             rich.Select(i, findTxe.Length)
             rich.ScrollToCaret()
+            ' The console shows its selection only while it has the focus.
+            rich.Focus()
         End If
     End Sub
 
