@@ -1,8 +1,8 @@
 ''' <summary>
 ''' A fixed 2-D plot of the matrix pairs (x(i), y(i)), drawn once on Load. Number = True draws every
 ''' pair in one set of axes with a legend (fplot, geoplot, dataplot); Number = False gives each pair
-''' its own small axes (subplot). The callers hand the pairs over last first, so the last index is
-''' the first pair typed. Each matrix is read row by row, as FormPlot does.
+''' its own small axes (subplot). Legend and cells follow the index order, as FormPlot's legend
+''' does. Each matrix is read row by row, as FormPlot does.
 ''' </summary>
 Public Class FormFPlot
     Public Number As Boolean '是否在同一坐标系中绘制所有曲线
@@ -45,7 +45,7 @@ Public Class FormFPlot
         ElseIf Number Then
             Dim All(x.Length - 1) As Integer
             For i As Integer = 0 To x.Length - 1
-                All(i) = x.Length - 1 - i
+                All(i) = i
             Next
             Dim Area As Rectangle = DrawAxes(G, Axes, New Rectangle(0, 0, BitMap.Width, BitMap.Height), All, Pens, "")
             '图例
@@ -57,14 +57,13 @@ Public Class FormFPlot
                 Top += 18
             Next
         Else
-            ' A grid of near-square cells, filled row by row in the order typed.
+            ' A grid of near-square cells, filled row by row.
             Dim Cols As Integer = CInt(Math.Ceiling(Math.Sqrt(x.Length)))
             Dim Rows As Integer = CInt(Math.Ceiling(x.Length / Cols))
             Dim W As Integer = BitMap.Width \ Cols
             Dim H As Integer = BitMap.Height \ Rows
-            For k As Integer = 0 To x.Length - 1
-                Dim i As Integer = x.Length - 1 - k
-                DrawAxes(G, Axes, New Rectangle((k Mod Cols) * W, (k \ Cols) * H, W, H), New Integer() {i}, Pens, CurveName(i))
+            For i As Integer = 0 To x.Length - 1
+                DrawAxes(G, Axes, New Rectangle((i Mod Cols) * W, (i \ Cols) * H, W, H), New Integer() {i}, Pens, CurveName(i))
             Next
         End If
         Axes.Dispose()

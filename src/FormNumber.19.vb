@@ -607,7 +607,7 @@ Partial Public Class FormNumber
             Exit Sub
         End If
         f1 = CDbl(s)
-        s = RegReplace(f, "\b" + x + "\b", x0)
+        s = RegReplace(f, "\b" + x + "\b", "(" & x0 & ")")
         Run_Function.PluralRunMain(s, fx, 0)
         s = fx.ToString
         f3 = CDbl(s)
@@ -625,7 +625,8 @@ Partial Public Class FormNumber
         '计算一维图形.把目标函数插入
         '切线的斜率为f1.则为
         For i = 0 To 19
-            s = RegReplace(f, "\b" + x + "\b", xl(0, i).ToString)
+            ' In brackets, so that a negative x is squared in x^2 rather than negated.
+            s = RegReplace(f, "\b" + x + "\b", "(" & xl(0, i).ToString & ")")
             Run_Function.PluralRunMain(s, fx, 0)
             s = fx.ToString
             yl(0, i) = CDbl(s)

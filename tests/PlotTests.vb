@@ -69,6 +69,19 @@ Public Class PlotTests
     End Sub
 
     <Fact>
+    Public Sub GeoplotDrawsTheCurveWithTangentAndNormal()
+        Run("pf ""x^2""")
+        Dim f As plugin.FormFPlot = Opens("geoplot(pf,-2,3)")
+        Assert.True(f.Number)
+        Assert.Equal("x^2", f.xyName(0))
+        ' At x0 - 10 = -12: the curve 144, the tangent -4*(x+2)+4 and the normal (x+2)/4+4.
+        Assert.Equal(144.0, f.y(0).K1(0, 0), 6)
+        Assert.Equal(44.0, f.y(1).K1(0, 0), 6)
+        Assert.Equal(1.5, f.y(2).K1(0, 0), 6)
+        f.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub DataplotDrawsAgainstIndexOrBins()
         Run("dv=[5,1;4,9]")
         Dim f As plugin.FormFPlot = Opens("dataplot(dv)")
