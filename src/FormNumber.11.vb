@@ -80,7 +80,7 @@ Partial Public Class FormNumber
         End If
         Try
             PlayFit = CInt(n)
-            indexN = indexN
+            indexN = CInt(erro)
         Catch test_In
             DispContant("参数填写有误")
             Return

@@ -49,10 +49,10 @@ Partial Public Class FormNumber
         Try
             K1 = CInt(n0)
             If CDbl(n0) < 1 Then
-                n0 = 2
+                K1 = 2
             End If
         Catch err As Exception
-            n0 = 2
+            K1 = 2
         End Try
         ' x and y must have the same row count and the same element count.
         If dimension_x <> dimension_y Or x__.Length <> y__.Length Then

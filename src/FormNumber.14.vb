@@ -332,7 +332,7 @@ Partial Public Class FormNumber
                 i = iComple.Length \ 3
                 Do While i > 0
                     i -= 1
-                    rStr = "(x^2+" + iComple(0, i).ToString + "*x+" + iComple(2, i).ToString + ")^" + iComple(2, i).ToString + "*" + rStr
+                    rStr = "(x^2+" + iComple(0, i).ToString + "*x+" + iComple(1, i).ToString + ")^" + iComple(2, i).ToString + "*" + rStr
                 Loop
 
             End If

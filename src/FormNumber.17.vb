@@ -83,7 +83,7 @@ Partial Public Class FormNumber
                 Call DispContant("无法识别的变量:" & valse) : Exit Sub
             End Try
             m = 0
-            n = 0
+            n = 0 : ReDim data(0, 0)
         Else
             Math1(i).GetK(data)
             m = Math1(i).m
