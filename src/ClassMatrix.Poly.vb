@@ -611,10 +611,10 @@ Partial Public Class ClassMatrix
         Dim rest() As Double = p, rest2() As Double, m, disc As Double
         For Each u As Double() In quads
             Dim factors As New List(Of Double())
-            disc = u(0) * u(0) - 4 * u(1)
             If u.Length = 1 Then
                 factors.Add({0, 1, u(0)})
-            ElseIf disc >= 0 Then
+            ElseIf u(0) * u(0) - 4 * u(1) >= 0 Then
+                disc = u(0) * u(0) - 4 * u(1)
                 disc = Math.Sqrt(disc) * If(u(0) < 0, -1, 1)
                 factors.Add({0, 1, (u(0) + disc) / 2})
                 factors.Add({0, 1, 2 * u(1) / (u(0) + disc)})
