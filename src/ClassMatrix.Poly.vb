@@ -594,7 +594,8 @@ Partial Public Class ClassMatrix
 
     ''' <summary>
     ''' Real factors of p as rows (a2, a1, a0, exponent): a constant row when the leading
-    ''' coefficient is not 1, then (x+c) as (0, 1, c, m) and (x^2+b*x+c) as (1, b, c, m).
+    ''' coefficient is not 1, then (x+c) as (0, 1, c, m) and (x^2+b*x+c) as (1, b, c, m), in
+    ''' that order.
     ''' Roots come from Bairstow's method on the square-free part p/gcd(p, p'); exponents from
     ''' dividing p by each factor while the remainder vanishes. Nothing on failure.
     ''' </summary>
@@ -633,6 +634,8 @@ Partial Public Class ClassMatrix
                 f.Add({t(0), t(1), t(2), Math.Max(m, 1)})
             Next
         Next
+        ' The constant first, then linear factors by increasing root, then quadratic ones.
+        f.Sort(Function(u, v) If(u(0) <> v(0), u(0).CompareTo(v(0)), If(u(1) <> v(1), u(1).CompareTo(v(1)), v(2).CompareTo(u(2)))))
         Return f
     End Function
 

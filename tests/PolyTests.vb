@@ -13,10 +13,10 @@ Public Class PolyTests
 
     <Fact>
     Public Sub RootsIncludeComplexAndRepeatedFactors()
-        Run("pr=[1,-4,5,-2]") : Run("pc=[2,0,8]")
-        Assert.Contains("ans = ""(x-2)*(x-1)^2""", Run("polyroots2(pr)"))
+        Run("pr=[1,-7,17,-17,6]") : Run("pc=[2,0,8]")
+        Assert.Contains("ans = ""(x-1)^2*(x-2)*(x-3)""", Run("polyroots2(pr)"))
         Assert.Contains("ans = ""2*(x^2+4)""", Run("polyroots2(pc)"))
-        Assert.Contains("=(x-2)*(x-1)^2", Run("polyfactors(pr)"))
+        Assert.Contains("=(x-1)^2*(x-2)*(x-3)", Run("polyfactors(pr)"))
     End Sub
 
     <Fact>
