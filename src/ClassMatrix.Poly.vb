@@ -446,8 +446,15 @@ Partial Public Class ClassMatrix
         Catch ex As Exception
             Return False
         End Try
+        Dim big As Double
+        For Each c As Double In r
+            big = Math.Max(big, Math.Abs(c))
+        Next
+        ' Coefficients at round-off level of the largest one are set to 0.
         For k = 0 To n
-            r(k, 0) = Math.Round(r(k, 0) * 2 / (b - a), 12) : r(k, 1) = Math.Round(r(k, 1) * 2 / (b - a), 12)
+            For j = 0 To 1
+                r(k, j) = If(Math.Abs(r(k, j)) <= 0.000000000001 * big, 0, r(k, j) * 2 / (b - a))
+            Next
         Next
         Return True
     End Function
@@ -785,23 +792,25 @@ Partial Public Class ClassMatrix
         Return p1
     End Function
 
-    ''' <summary>Nodes (first n) and weights (last n) of the n-point Gauss-Legendre rule on [-1, 1].</summary>
+    ''' <summary>
+    ''' Nodes (first n) and weights (last n) of the n-point Gauss-Legendre rule on [-1, 1], by
+    ''' Newton's method on P_n evaluated through its three-term recurrence.
+    ''' </summary>
     Private Function LegendreNodes(ByVal n As Integer) As Double()
-        Dim c() As Double = LegendrePoly(n), d() As Double = PolyDerivative(PolyReverse(c)), r(2 * n - 1), t, dt As Double
+        Dim r(2 * n - 1), t, dt, p0, p1, p2, d As Double
         For i As Integer = 0 To n - 1
             t = Math.Cos(Math.PI * (i + 0.75) / (n + 0.5))
-            Do
-                dt = PolyValue(PolyReverse(c), t) / PolyValue(d, t)
-                t -= dt
-            Loop While Math.Abs(dt) > 0.000000000000001
-            r(i) = t : r(n + i) = 2 / ((1 - t * t) * PolyValue(d, t) ^ 2)
+            For it As Integer = 1 To 100
+                p1 = 1 : p0 = 0
+                For j As Integer = 1 To n
+                    p2 = p0 : p0 = p1 : p1 = ((2 * j - 1) * t * p0 - (j - 1) * p2) / j
+                Next
+                d = n * (t * p1 - p0) / (t * t - 1)
+                dt = p1 / d : t -= dt
+                If Math.Abs(dt) <= 0.0000000000000003 Then Exit For
+            Next
+            r(i) = t : r(n + i) = 2 / ((1 - t * t) * d * d)
         Next
-        Return r
-    End Function
-
-    Private Function PolyReverse(ByVal p() As Double) As Double()
-        Dim r() As Double = CType(p.Clone, Double())
-        Array.Reverse(r)
         Return r
     End Function
 
