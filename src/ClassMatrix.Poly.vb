@@ -57,7 +57,7 @@ Partial Public Class ClassMatrix
     Public Function Math_Matrix_PolyRoots(ByVal A(,) As Double, ByRef linear(,) As Double, ByRef quad(,) As Double) As Short
         Dim f As List(Of Double()) = PolyRealFactors(PolyFromMatrix(A))
         If f Is Nothing Then Return 2
-        Dim nl, nq, i As Integer
+        Dim nl, nq As Integer
         For Each t As Double() In f
             If t(0) = 0 AndAlso t(1) <> 0 Then nl += 1 Else If t(0) <> 0 Then nq += 1
         Next
