@@ -333,7 +333,8 @@ Partial Public Class ClassMatrix
 
     ''' <summary>
     ''' Least-squares polynomial of the given degree through the m-row data (x, y), solved on the
-    ''' Vandermonde matrix by Math_Matrix_GolubSolve; K(p,0) is the coefficient of x^p.
+    ''' Vandermonde matrix by Math_Matrix_GolubSolve; K(p,0) is the coefficient of x^p, cleaned
+    ''' of round-off like the factors of PolyRealFactors.
     ''' </summary>
     Public Function Math_Matrix_PolyFit(ByVal x(,) As Double, ByVal y(,) As Double, ByVal m As Integer, ByVal degree As Integer, ByRef K(,) As Double) As Boolean
         Dim xs() As Double = PolyFromMatrix(x), ys() As Double = PolyFromMatrix(y)
@@ -345,7 +346,11 @@ Partial Public Class ClassMatrix
                 V(i, j) = V(i, j - 1) * xs(i)
             Next
         Next
-        Return Math_Matrix_GolubSolve(V, xs.Length, b, 0, K)
+        If Not Math_Matrix_GolubSolve(V, xs.Length, b, 0, K) Then Return False
+        For i As Integer = 0 To degree
+            K(i, 0) = CleanValue(K(i, 0))
+        Next
+        Return True
     End Function
 
     ''' <summary>Least-squares line y = a0 + k*x through the data; False for fewer than 2 distinct x.</summary>

@@ -430,7 +430,7 @@ Partial Public Class FormNumber
                     t += (a(0, 1) + a(j, 1)) * (a(0, 1) + a(j, 1))
                     If t < m Then m = t : k = j
                 Next
-                t = a(0, 0) * a(k, 0) + a(0, 1) * a(k, 1) : m = a(0, 0) + a(k, 0)
+                t = a(0, 0) * a(k, 0) - a(0, 1) * a(k, 1) : m = a(0, 0) + a(k, 0)
                 rStr = "(x^2+" + m.ToString + "*x+" + t.ToString + ")*" + rStr
                 ' Element k is removed before element 0 so that k still points at the partner.
                 ' Removing 0 first would move the partner to k-1.

@@ -20,6 +20,14 @@ Public Class PolyTests
     End Sub
 
     <Fact>
+    Public Sub RootsByCompanionEigenvalues()
+        Run("pe=[1,-3,2]") : Run("pw=[1,0,1]")
+        Assert.Matches("x\(1\)= 2\s+x\(2\)= 1", Run("polyroot(pe)"))
+        Assert.Matches("x\(1\)= 1i\s+x\(2\)= -1i", Run("polyroot(pw)"))
+        Assert.Contains("ans = ""(x^2+0*x+1)""", Run("polyroots(pw)"))
+    End Sub
+
+    <Fact>
     Public Sub ZeroDivisorIsRefused()
         Run("pn=[1,-3,2]") : Run("pz=[0,0]")
         Assert.Contains("第二个多项式矩阵全为0元素", Run("polydiv(pn,pz)"))
@@ -67,9 +75,12 @@ Public Class PolyTests
     End Sub
 
     <Fact>
-    Public Sub LineFit()
-        Run("lx=[0,1,2,3]") : Run("ly=[1,3,5,7]")
+    Public Sub Fitting()
+        Run("lx=[0,1,2,3]") : Run("ly=[1,3,5,7]") : Run("lz=[1.1,2.9,5.2,6.8]")
         Assert.Contains("ans = ""1+2*x""", Run("linefit(lx,ly)"))
+        Assert.Contains("""2*x+1""", Run("polyfit(lx,ly,1)"))
+        Assert.Contains("""-0.05*x^2+2.09*x+1.04""", Run("polyfit(lx,lz,2)"))
+        Assert.Contains("""2.09*x+1.04""", Run("polyfit(lx,lz,2,1)"))
     End Sub
 
     <Fact>
