@@ -28,6 +28,14 @@ Public Class PolyTests
     End Sub
 
     <Fact>
+    Public Sub SymbolicPolynomials()
+        Run("sf ""x^2-3*x+2""") : Run("sg ""x-1""")
+        Assert.Contains("ans = ""(x-1)*(x-2)""", Run("polyroots(sf)"))
+        Assert.Matches("ans =\s*\[ 1\.0+ +-3\.0+ +2\.0+ \]", Run("polymatrix(sf)"))
+        Assert.Contains("ans = ""x-2""", Run("polydiv(sf,sg)"))
+    End Sub
+
+    <Fact>
     Public Sub ZeroDivisorIsRefused()
         Run("pn=[1,-3,2]") : Run("pz=[0,0]")
         Assert.Contains("第二个多项式矩阵全为0元素", Run("polydiv(pn,pz)"))
@@ -92,6 +100,12 @@ Public Class PolyTests
         Run("ty=[1,0;2,0;3,0]")
         Assert.Contains("请检查输入的格式", Run("fft(ty)"))
         Assert.Contains("数字变量超出范围:9", Run("dft(ty,9)"))
+    End Sub
+
+    <Fact>
+    Public Sub FourierSeries()
+        Run("sx ""x""")
+        Assert.Matches("ans =\s*\[ 6\.28318530717958 +0\.0+\s+0\.0+ +-2\.0+\s", Run("fser(sx,3)"))
     End Sub
 
     <Fact>
