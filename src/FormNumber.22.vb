@@ -322,7 +322,7 @@ Partial Public Class FormNumber
             a = Mid(a, 2, a.Length - 1)
         End If
         a = a.Replace("*" & x & "^0", "")
-        a = RegReplace(a, x & "^1" & "\b", x)
+        a = RegReplace(a, x & "\^1" & "\b", x)
         a = RegReplace(a, "\b1" & "\*", "")
         a = "方程:" & a & "=0 的根如下" & vbNewLine
         ' This finds the leading nonzero coefficient. All zeros leaves index = index2+1, so b goes
