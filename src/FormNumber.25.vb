@@ -304,7 +304,7 @@ Partial Public Class FormNumber
         For i = 0 To j
             tag(i) = 1.57496328
         Next
-        i = GetSymIndex(x01)
+        i = GetMathIndex(x01)
         If i <> -1 Then '是矩阵变量
             Dim k, m, n, c, rows As Integer
             rows = Math1(i).m - 1
