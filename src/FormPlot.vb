@@ -1906,7 +1906,7 @@ P:      Point1.X = -1
             If t.EndsWith(".xls") Then
                 FormNumber.SaveAsExcelFile(SaveFile.FileName, Matrix_has, emp, emp)
             Else
-                FormNumber.Run_Function.Txt_Write(SaveFile.FileName, Matrix_has, emp, emp)
+                FormNumber.Run_Function.Txt_Write(SaveFile.FileName, emp, Matrix_has, emp)
             End If
             ReDim Preserve FormNumber.Math1(I)
             FormNumber.Run_Function.GotoFileAndSelectFile(SaveFile.FileName)
