@@ -1662,7 +1662,7 @@ Partial Public Class FormNumber
                     Else
                         DispContant("BgIsPrime函数只接收1个参数")
                     End If
-                ElseIf comment = "Bgcombination" Then
+                ElseIf comment = "bgcombination" Then
                     If tmp.Length = 2 Then
                         Combination(tmp(0), tmp(1), name_)
                     Else

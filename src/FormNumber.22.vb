@@ -685,7 +685,7 @@ Partial Public Class FormNumber
             DispContant("参数有误")
             Exit Sub
         End Try
-        number = Run_Function.BigNumberSqrt2(number, nsqrt2, np)
+        number = Run_Function.BigNumberSqrt2(number, nsqrt2, index)
         np = SymIndex(name_)
 
         SymsMath(1, np) = number

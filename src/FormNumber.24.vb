@@ -260,8 +260,8 @@ Partial Public Class FormNumber
             End If
         ElseIf Is1 = 2 Then
             ' Limbs are base 1e9, which is even, so the parity of the lowest limb is the parity of
-            ' the whole number.
-            If n(0) Mod 2 = 0 Then
+            ' the whole number; 2 is the even prime.
+            If n(0) Mod 2 = 0 And Not (n.Length = 1 And n(0) = 2) Then
                 DispContant("非素数")
                 Exit Sub
             End If

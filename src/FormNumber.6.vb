@@ -212,7 +212,7 @@ Partial Public Class FormNumber
 
     ''' <summary>
     ''' Returns -1 for a &lt; 1, 0 for 1 and for primes, otherwise the smallest divisor above 1; any
-    ''' even a, 2 included, returns 2.
+    ''' even a above 2 returns 2.
     ''' </summary>
     Private Function IsPrimeNumber(ByVal a As Long) As Integer
         Dim k, k1 As Integer
@@ -222,11 +222,11 @@ Partial Public Class FormNumber
             Case Is < 1
                 Return -1
         End Select
-        If a Mod 2 = 0 Then Return 2
+        If a Mod 2 = 0 And a > 2 Then Return 2
         ' CInt rounds to nearest, so k1 may exceed the floor of the root by one, which only widens
         ' the search. a must stay below about 4.6e18 or CInt throws OverflowException.
         k1 = CInt(Math.Sqrt(a))
-        ' Here a is odd with a root below 2.5, so 3 or 5, both prime.
+        ' Here a is 2, or odd with a root below 2.5 (3 or 5): all prime.
         If (k1 < 3) Then Return 0
         Dim p() As Boolean
         ReDim p(k1)
