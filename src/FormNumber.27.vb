@@ -38,7 +38,7 @@ Partial Public Class FormNumber
         ss = RegReplace(ss, "#", ";")
         p2 = New Regex(";{2,}")    '2个多个分号变一个
         ss = p2.Replace(ss, ";")
-        ss = RegReplace(ss, "\n", "|")           '回车替换为|
+        ss = RegReplace(ss, "\r?\n", "|")        '回车替换为|
         ss = RegReplace(ss, "\|{2,}", "|")       '解释器里面不允许使用几个分号
         If ss.StartsWith("|") Then
             If ss.Length <= 1 Then Exit Sub

@@ -149,9 +149,9 @@ Partial Public Class FormNumber
                 End If
                 Incase(0, 0) = Math.Log(Math.Abs(k1(0, 0)))
                 If k1(0, 0) < 0 Then
-                    Incase(0, 1) = -3.14159265358979
-                    Incase(0, 2) = -3.14159265358979
-                    Incase(0, 3) = -3.14159265358979
+                    Incase(0, 1) = 3.14159265358979 / Math.Sqrt(3)
+                    Incase(0, 2) = 3.14159265358979 / Math.Sqrt(3)
+                    Incase(0, 3) = 3.14159265358979 / Math.Sqrt(3)
                 End If
             End If
             '幂运算        
@@ -330,8 +330,9 @@ Partial Public Class FormNumber
                 Incase(0, i) = (k2(0, i) - Incase(0, i)) / 2
             Next
         ElseIf Type_ < 37 Then
-            ' The axis v/|v| is written into k2's imaginary slots. With no vector part, each slot
-            ' is set to 1.
+            ' The unit axis v/|v| is written into k2, replacing the caller's placeholder "1". With
+            ' no vector part, the axis is (1,1,1)/sqrt(3).
+            k2(0, 0) = 0
             For i = 1 To 3
                 Outcase(0, 0) += k1(0, i) ^ 2
             Next
@@ -342,14 +343,14 @@ Partial Public Class FormNumber
                 Next
             Else
                 For i = 1 To 3
-                    k2(0, i) = 1
+                    k2(0, i) = 1 / Math.Sqrt(3)
                 Next
             End If
             If Type_ = 33 Then
                 Incase = quaternions_Call(k1, k2, 2)
                 Outcase = quaternions_Call(Incase, Outcase2, 29)
             ElseIf Type_ = 34 Then
-                Outcase = quaternions_Call(k1, Outcase2, 29)
+                Outcase = quaternions_Call(k1, Outcase2, 30)
             ElseIf Type_ = 35 Then
                 Incase = quaternions_Call(k1, k2, 2)
                 Outcase = quaternions_Call(Incase, Outcase2, 31)
