@@ -73,7 +73,7 @@ Partial Public Class FormNumber
         L1 = mm1.Length
         ' User-defined functions are tried before every built-in, so a defined function with a
         ' built-in's name takes precedence.
-        If RunDefineFunctions(varName, Symbol1, mm1) Then Exit Sub
+        If RunDefineFunctions(If(varName = "", "ans", varName), Symbol1, mm1) Then Exit Sub
         If L1 = 1 Then '有一个参数的，可以是数字或变量名
             ' GetMathIndex returns -1 when the argument is not a stored variable; the Else branch
             ' then reads it as a number.
