@@ -203,7 +203,7 @@ Public Class FormSet
             If My.Computer.FileSystem.DirectoryExists(path) = False Then
                 My.Computer.FileSystem.CreateDirectory(path)
             End If
-            FormNumber.HistoryPlural = path & "Plural.sk"
+            FormNumber.HistoryPlural = path & "HistoryPlural.sk"
             path = path & "History"
             FormNumber.History = path & "Matrix.sk"
             ' Each session mark is a new line starting with "//", then the time as year/month/day
