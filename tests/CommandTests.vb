@@ -118,21 +118,31 @@ Public Class CommandTests
     End Sub
 
     <Fact>
-    Public Sub HelpMenuOpensTheMatrixIndexPage()
+    Public Sub HelpOpensTheTopicsTheCodeNames()
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
         IO.Directory.CreateDirectory(dir)
         Dim viewer As String = IO.Path.Combine(dir, "viewer")
-        IO.File.WriteAllText(viewer, "#!/bin/sh" & vbLf & "echo ""$1"" > """ & dir & "/topic""" & vbLf)
+        Dim topic As String = IO.Path.Combine(dir, "topic")
+        IO.File.WriteAllText(viewer, "#!/bin/sh" & vbLf & "echo ""$1"" > """ & topic & """" & vbLf)
         Diagnostics.Process.Start("chmod", "+x " & viewer).WaitForExit()
         Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", viewer)
+        Dim shown = Function(action As Action) As String
+                        IO.File.Delete(topic)
+                        action()
+                        For i As Integer = 1 To 100
+                            If IO.File.Exists(topic) AndAlso IO.File.ReadAllText(topic) <> "" Then Exit For
+                            Threading.Thread.Sleep(100)
+                        Next
+                        Return IO.File.ReadAllText(topic).Trim()
+                    End Function
+        Assert.EndsWith("/Calculator/help.chm::/矩阵运算/inv.htm", shown(Sub() Run("help(inv)")))
         Main.RichTextBox_math1.SelectionLength = 0
-        Main.ToolStripMenuItem10.PerformClick()
-        Dim topic As String = IO.Path.Combine(dir, "topic")
-        For i As Integer = 1 To 100
-            If IO.File.Exists(topic) AndAlso IO.File.ReadAllText(topic) <> "" Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Assert.EndsWith("/Calculator/help.chm::/矩阵运算.html", IO.File.ReadAllText(topic).Trim())
+        Assert.EndsWith("/Calculator/help.chm::/矩阵运算.html", shown(Sub() Main.ToolStripMenuItem10.PerformClick()))
+        Dim express As RichTextBox = Main.RichTextBox_express
+        Assert.EndsWith("/Calculator/help.chm::/算式解析/sin.htm", shown(Sub()
+                                                                      express.AppendText(vbLf & "sin")
+                                                                      Main.RichTextBox_express_KeyDown(express, New KeyEventArgs(Keys.Enter))
+                                                                  End Sub))
     End Sub
 
     <Fact>
@@ -150,6 +160,6 @@ Public Class CommandTests
         Assert.Contains("Round函数只接受1-2个参数", Run("round(eb)"))
         Assert.Contains("变量名称必须以字母开头:1a", Run("1a=[1,2]"))
         Assert.Contains("禁用的变量名称:sk1", Run("sk1=[1]"))
-        Assert.Contains("文件丢失:Private.sym", Run("iloveyou"))
+        Assert.Contains("文件丢失:Private.sym", Run("iloveyou()"))
     End Sub
 End Class
