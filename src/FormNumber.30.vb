@@ -493,7 +493,7 @@ Partial Public Class FormNumber
             Next
             call_ &= ")"
             sk &= vbCrLf & "Dim skret As Object=" & call_
-            sk &= vbCrLf & "If IsNumeric(skret) "
+            sk &= vbCrLf & "If IsNumeric(skret) Or IsArray(skret)"
             sk &= vbCrLf & "If IsArray(skret)"
             sk &= vbCrLf & "Dim sk_i,sk_j,sk_m,sk_n As Integer"
             sk &= vbCrLf & "sk_m=skret.GetLength(0)"

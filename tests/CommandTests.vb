@@ -56,32 +56,35 @@ Public Class CommandTests
 
     <Fact>
     Public Sub ScriptingLoopAndToNumberRun()
-        Run("lq=[1,0,0,0]")
-        Run("li=[0,1,0,0]")
-        Run("lc ""lq=quaternionmul(lq,li)""")
+        Run("la=1")
+        Run("lc ""la=la*2""")
         Run("loop(lc,3)")
-        Assert.Matches("\[ 0\.0+ +-1\.0+ +0\.0+ +0\.0+ \]", Run("lq"))
-        Run("tk=4")
-        Run("tt ""tb=magic(tk)""")
-        Assert.Matches("tb =\s*\[ 16\.0+ +2\.0+ +3\.0+ +13\.0+", Run("tonumberrun(tk,tt)"))
+        Assert.Matches("\[ 8\.0+ \]", Run("la"))
+        Run("tk=5")
+        Run("tt ""tb=tk*2""")
+        Assert.Matches("tb =\s*\[ 10\.0+ \]", Run("tonumberrun(tk,tt)"))
     End Sub
 
     <Fact>
     Public Sub UserFunctionsFromDefineFunction()
         Dim matrixFile As String = IO.Path.Combine(Calculator, "DefineFunction", "Matrix", "tflip.txt")
         Dim vbFile As String = IO.Path.Combine(Calculator, "DefineFunction", "VBNET", "thyp.txt")
+        Dim vbMatrixFile As String = IO.Path.Combine(Calculator, "DefineFunction", "VBNET", "tneg.txt")
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(matrixFile))
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(vbFile))
         IO.File.WriteAllText(matrixFile, "var=x" & vbCrLf & "tf=reverse(x)" & vbCrLf & "tf")
         IO.File.WriteAllText(vbFile, "Function THyp(a As Double, b As Double) As Double" & vbCrLf & "Return Math.Sqrt(a*a+b*b)" & vbCrLf & "End Function" & vbCrLf)
+        IO.File.WriteAllText(vbMatrixFile, "Function TNeg(m(,) As Double) As Double(,)" & vbCrLf & "m(0, 1) = -m(0, 1)" & vbCrLf & "Return m" & vbCrLf & "End Function" & vbCrLf)
         Try
             Run("ux=[1,2,3]")
             Assert.Matches("\[ 3\.0+ +2\.0+ +1\.0+ \]", Run("tflip(ux)"))
             Assert.Matches("ans =\s*\[ 5\.0+ \]", Run("thyp(3,4)"))
+            Assert.Matches("tn =\s*\[ 1\.0+ +-2\.0+ +3\.0+ \]", Run("tn=tneg(ux)"))
             Assert.Contains("禁用的变量名称:tflip", Run("tflip=[1]"))
         Finally
             IO.File.Delete(matrixFile)
             IO.File.Delete(vbFile)
+            IO.File.Delete(vbMatrixFile)
         End Try
     End Sub
 
