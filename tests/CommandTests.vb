@@ -42,11 +42,12 @@ Public Class CommandTests
     End Sub
 
     <Fact>
-    Public Sub PrimesCharacterCodesAndRegularExpressions()
+    Public Sub PrimesBitsCharacterCodesAndRegularExpressions()
         Assert.Contains("非素数.因为其有一个质数:7", Run("isprime(91)"))
         Assert.Contains("""61,62,63""", Run("stringtoascii(abc)"))
         Run("hx ""61,62,63""")
         Assert.Contains("""abc""", Run("asciitostring(hx)"))
+        Assert.Contains("""F""", Run("bgxor(ff,f0)"))
         Dim f As String = IO.Path.GetTempFileName()
         IO.File.WriteAllText(f, "abc 123 def 45")
         Run("rf """ & f & """")
