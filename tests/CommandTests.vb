@@ -164,6 +164,6 @@ Public Class CommandTests
         Assert.Contains("Round函数只接受1-2个参数", Run("round(eb)"))
         Assert.Contains("变量名称必须以字母开头:1a", Run("1a=[1,2]"))
         Assert.Contains("禁用的变量名称:sk1", Run("sk1=[1]"))
-        Assert.Contains("文件丢失:Private.sym", Run("iloveyou()"))
+        Assert.Contains("文件丢失:Private.sym", Run("iloveyou"))
     End Sub
 End Class
