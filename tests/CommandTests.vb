@@ -25,7 +25,7 @@ Public Class CommandTests
         IO.Directory.CreateDirectory(dir)
         IO.File.WriteAllText(IO.Path.Combine(dir, "main.vb"), "Function Main() As String" & vbLf & "Return ""1""" & vbLf & "End Function")
         IO.File.WriteAllText(IO.Path.Combine(dir, "script.txt"), "getcode(saved.vb)" & vbCrLf & "sp """ & dir & "/main.vb""" & vbCrLf & "sr=runvbnetcode(sp)" & vbCrLf & "applicationexit()" & vbCrLf)
-        Dim start As New Diagnostics.ProcessStartInfo("mono", """" & GetType(plugin.FormNumber).Assembly.Location & """ script.txt") With {.UseShellExecute = False, .WorkingDirectory = dir, .RedirectStandardError = True}
+        Dim start As New Diagnostics.ProcessStartInfo("mono", """" & GetType(plugin.FormNumber).Assembly.Location & """ script.txt") With {.UseShellExecute = False, .WorkingDirectory = dir}
         Dim p As Diagnostics.Process = Diagnostics.Process.Start(start)
         If Not p.WaitForExit(60000) Then p.Kill()
         Assert.StartsWith("Function Main()", IO.File.ReadAllText(IO.Path.Combine(dir, "saved.vb")).TrimStart(ChrW(&HFEFF)))
