@@ -21,6 +21,7 @@ Public Class FormFind
     Private Sub FormFind_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         FormNumber.SetApplicationBackColorCall(Me, FormNumber.BackColor)
         Me.TopMost = FormNumber.TopMost
+        Me.Owner = FormNumber
         FormNumber.OpenForm(Me, FormNumber.Opacity)
     End Sub
 

@@ -866,15 +866,16 @@ Partial Public Class FormNumber
             Case "p"
                 If comment = "plot3" Then
                     ' e may be Nothing here. When it is not, suppressing the key stops Enter from
-                    ' reaching the RichTextBox, and the newline is appended by hand before the
-                    ' plot output. cloud, contour and surf follow the same steps.
+                    ' reaching the RichTextBox, and the newline is appended by hand after the
+                    ' plot call, so that a message of Plot3D ends with it too. cloud, contour and
+                    ' surf follow the same steps.
                     If Not e Is Nothing Then
                         e.SuppressKeyPress = True
                     End If
-                    RichTextBox_math1.AppendText(vbCrLf)
                     ' Plot3D receives the whole argument array without a count check. Modes: 0
                     ' plot3, 1 cloud, 2 surf, 4 contour.
                     Plot3D(tmp, 0)
+                    RichTextBox_math1.AppendText(vbCrLf)
                 ElseIf comment = "polyfit" Then
                     If tmp.Length = 2 Then
                         ' PolyFit_Call defaults: third "2", fourth "0".
@@ -1221,8 +1222,8 @@ Partial Public Class FormNumber
                     If Not e Is Nothing Then
                         e.SuppressKeyPress = True
                     End If
-                    RichTextBox_math1.AppendText(vbCrLf)
                     Plot3D(tmp, 2) 'surf('4*sin(x)*sin(y)',0,5,-4,4);
+                    RichTextBox_math1.AppendText(vbCrLf)
                 ElseIf comment = "sort" Then
                     SortNumber(tmp, name_)
                 ElseIf comment = "save" Then
@@ -2111,14 +2112,14 @@ Partial Public Class FormNumber
                     If Not e Is Nothing Then
                         e.SuppressKeyPress = True
                     End If
-                    RichTextBox_math1.AppendText(vbCrLf)
                     Plot3D(tmp, 1) 'cloud('4*sin(x)*sin(y)',0,5,-4,4);
+                    RichTextBox_math1.AppendText(vbCrLf)
                 ElseIf comment = "contour" Then
                     If Not e Is Nothing Then
                         e.SuppressKeyPress = True
                     End If
-                    RichTextBox_math1.AppendText(vbCrLf)
                     Plot3D(tmp, 4) 'contour('4*sin(x)*sin(y)',0,5,-4,4);
+                    RichTextBox_math1.AppendText(vbCrLf)
                 ElseIf comment = "cmoment" Then
                     If tmp.Length = 1 Then
                         ' Moment mode 2 is cmoment, with a default third value of "2". omoment

@@ -390,7 +390,7 @@ Partial Public Class FormNumber
                 DispContant("错误的数字索引:" & temp2(1))
                 Return True
             End Try
-            If Int32_1 * index2 > Dbl_2.Length Or Int32_1 > Int32_2 Or Int32_1 < 1 Or index2 < 1 Then
+            If index2 > Dbl_2.Length \ Int32_2 Or Int32_1 > Int32_2 Or Int32_1 < 1 Or index2 < 1 Then
                 DispContant("(" & temp2(0) & "," & temp2(1) & ")索引超出矩阵" & comment & "的数组范围")
                 Return True
             End If

@@ -159,25 +159,19 @@ Partial Public Class FormNumber
 
                             t1(0, 0) = t1(0, 0) - l1(0, i) * l1(0, i)
                             t1(0, 1) = t1(0, 1) + l1(0, i) * l4(0, i)
-                            t1(0, 2) = l1(0, i) * (l3(0, i) - l2(0, i))
+                            t1(0, 2) = t1(0, 2) + l1(0, i) * (l3(0, i) - l2(0, i))
                             t1(1, 0) = t1(1, 0) - l4(0, i) * l1(0, i)
                             t1(1, 1) = t1(1, 1) + l4(0, i) * l4(0, i)
-                            t1(1, 2) = l4(0, i) * (l3(0, i) - l2(0, i))
+                            t1(1, 2) = t1(1, 2) + l4(0, i) * (l3(0, i) - l2(0, i))
 
                         Next i
                         '求得二元一次的值.
-
-                        Dim fd As Double = t1(0, 0)
-                        t1(0, 0) = t1(0, 0) * t1(1, 0)
-                        t1(0, 1) = t1(0, 1) * t1(1, 0)
-                        t1(0, 2) = t1(0, 2) * t1(1, 0)
-                        t1(0, 0) = t1(0, 0) * fd
-                        t1(0, 1) = t1(0, 1) * fd
-                        t1(0, 2) = t1(0, 2) * fd
-
+                        ' Row k holds t1(k,0)*s + t1(k,1)*t + t1(k,2) = 0. Row 0 times t1(1,0) less
+                        ' row 1 times t1(0,0) drops s and leaves par(0)*t = par(1). Row 0 is kept as
+                        ' it is, so s follows from it even when d1 and d2 are perpendicular.
                         par = New Double(1) {}
-                        par(0) = t1(0, 1) - t1(1, 1)
-                        par(1) = t1(1, 2) - t1(0, 2)
+                        par(0) = t1(0, 1) * t1(1, 0) - t1(1, 1) * t1(0, 0)
+                        par(1) = t1(1, 2) * t1(0, 0) - t1(0, 2) * t1(1, 0)
                         ' Both zero is handled as parallel lines. P2 is projected onto the second
                         ' line, P4 + d2*((P2-P4)·d2/|d2|²), and the distance is from P2 to that
                         ' foot.

@@ -431,12 +431,12 @@ Partial Public Class FormNumber
             End While
         Next
         ' With N sorted values, t = p*N. Assigning to an Integer rounds, so i is stepped down to
-        ' floor(t). An exact index uses d(i), otherwise the average of d(i-1) and d(i). For N=10
-        ' and p=0.25, t=2.5, i=2, and the result is (d(1)+d(2))/2. For p=0.5 the result is d(5).
+        ' floor(t). An exact index uses the average of d(i-1) and d(i), otherwise d(i). For N=10
+        ' and p=0.25, t=2.5, i=2, and the result is d(2). For p=0.5 the result is (d(4)+d(5))/2.
         t = p * d.Length
         i = t
         If i > t Then i -= 1
-        If i * 1.0 = t Then
+        If i * 1.0 <> t Then
             t = d(i)
         ElseIf i > 0 Then
             t = d(i) + d(i - 1)

@@ -564,13 +564,13 @@ Partial Public Class FormNumber
             ' An optional first line "var=p1,p2" names the parameters. Each is replaced as a whole
             ' word by the passed argument.
             If Path_.StartsWith("var=") Then
-                ' i is the index just before the line feed, so a CRLF line end is assumed. For
-                ' "var=a,b" plus CRLF, the line feed is at 8 and i=7. Mid(...,5,3) gives "a,b",
-                ' and the body starts at index 9. With no line feed, i is -2 and the header stays
-                ' in the script.
+                ' i is the index just before the line feed, and a carriage return there is dropped,
+                ' so LF and CRLF line ends both work. For "var=a,b" plus CRLF, the line feed is at
+                ' 8 and i=7. Mid(...,5,4) gives "a,b" and the CR, and the body starts at index 9.
+                ' With no line feed, i is -2 and the header stays in the script.
                 Dim i As Integer = Path_.IndexOf(ControlChars.Lf) - 1
                 If i > 1 Then
-                    File_ = Mid(Path_, 5, i - 4).Replace(" ", "")
+                    File_ = Mid(Path_, 5, i - 3).Replace(" ", "").Replace(vbCr, "")
                     i += 2
                     Path_ = Mid(Path_, i + 1, Path_.Length - i)
                     Dim vars() As String

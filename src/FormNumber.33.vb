@@ -389,6 +389,7 @@ Partial Public Class FormNumber
         Dim Math_index As Integer = MathIndex(Name_)
         ' TickCount is milliseconds since system start and wraps to negative after about 24.9
         ' days. The difference between two readings is therefore the meaningful value.
+        Math1(Math_index).K1 = New Double(0, 0) {}
         Math1(Math_index).K1(0, 0) = Environment.TickCount
         Math1(Math_index).m = 1
         显示矩阵(Math1(Math_index).K1, 1, Math_index)

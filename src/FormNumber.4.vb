@@ -138,7 +138,8 @@ Partial Public Class FormNumber
             DN -= 1
         Loop
         ' The nodes ±0.861136 and ±0.339981 carry weights 0.347855 and 0.652145; each block adds
-        ' one node's weighted term to every f(k).
+        ' one node's weighted term to every f(k). The weights total 2 over [-1, 1], so each sum is
+        ' returned times (b-a)/2.
         funs += vbNewLine + "x=-0.861136311594054"
         pnow = ss.Length
         Do While pnow > 0
@@ -169,7 +170,7 @@ Partial Public Class FormNumber
         Loop
         funs += vbNewLine + "dim ret as string"
         For pnow = 0 To ss.Length - 1
-            funs += vbNewLine + "ret+=f(" & pnow.ToString & ").tostring+"","""
+            funs += vbNewLine + "ret+=(f(" & pnow.ToString & ")*(" & b & "-" & a & ")/2).tostring+"","""
         Next
         funs += vbNewLine + "return ret" + vbNewLine + "end function"
         funs = RunCode(funs)

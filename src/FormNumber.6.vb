@@ -818,7 +818,7 @@ Partial Public Class FormNumber
         sFunction &= vbCrLf + "sk2=sk2+" & f
 
         sFunction &= vbCrLf + "Next"
-        sFunction &= vbCrLf + "sk2*=sk1"
+        sFunction &= vbCrLf + "sk2*=sk1*(" & b & "-" & a & ")/2"
         sFunction &= vbCrLf + "Return sk2.ToString" + vbCrLf + "End Function"
 
         sFunction = RunCode(sFunction)

@@ -719,15 +719,14 @@ skipa:
     ''' so opening a file does not change the type restriction used by Save As.
     ''' </summary>
     Private Sub OpenFile(ByVal FilePath As String)
-        FilePath = FilePath.ToLower
         Dim Temp As String
-        If FilePath.EndsWith(".rtf") Then
+        If FilePath.ToLower.EndsWith(".rtf") Then
             ' RTF keeps its saved colours, and IsPop -1 stops TextChanged from recolouring on
             ' load.
             IsPop = -1
             RichTextBox_Code.LoadFile(FilePath)
             IsPop = 0
-        ElseIf FilePath.EndsWith(".data") Then
+        ElseIf FilePath.ToLower.EndsWith(".data") Then
             Temp = IO.Path.GetTempFileName
             My.Forms.FormNumber.Run_Function.GZipDeCompress(FilePath, Temp)
             IsPop = -1
@@ -735,7 +734,7 @@ skipa:
             IsPop = 0
             My.Computer.FileSystem.DeleteFile(Temp)
         Else
-            If FilePath.EndsWith(".html") Or FilePath.EndsWith(".htm") Then
+            If FilePath.ToLower.EndsWith(".html") Or FilePath.ToLower.EndsWith(".htm") Then
                 RichTextBox_HighlightFunction.Text = My.Forms.FormNumber.Run_Function.OpenHtml(FilePath)
             Else
                 RichTextBox_HighlightFunction.Text = My.Computer.FileSystem.ReadAllText(FilePath, System.Text.Encoding.Default)

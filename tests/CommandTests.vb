@@ -17,6 +17,9 @@ Public Class CommandTests
         Run("sz=[1,2,3;4,5,6]")
         Assert.Matches("\[ 2\.0+ +3\.0+ \]", Run("size(sz)"))
         Assert.Contains("sz:变量已经清除", Run("die(sz)"))
+        ' The target ans holds a 3x3 matrix when the tick count is put into it.
+        Run("magic(3)")
+        Assert.Matches("ans =\s*\[ -?\d+\.0+ \]", Run("getstartuptime()"))
     End Sub
 
     <Fact>
@@ -71,19 +74,24 @@ Public Class CommandTests
         Dim matrixFile As String = IO.Path.Combine(Calculator, "DefineFunction", "Matrix", "tflip.txt")
         Dim vbFile As String = IO.Path.Combine(Calculator, "DefineFunction", "VBNET", "thyp.txt")
         Dim vbMatrixFile As String = IO.Path.Combine(Calculator, "DefineFunction", "VBNET", "tneg.txt")
+        Dim lfFile As String = IO.Path.Combine(Calculator, "DefineFunction", "Matrix", "tsq.txt")
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(matrixFile))
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(vbFile))
         IO.File.WriteAllText(matrixFile, "var=x" & vbCrLf & "tf=reverse(x)" & vbCrLf & "tf")
+        IO.File.WriteAllText(lfFile, "var=x" & vbLf & "ans=x*x")
         IO.File.WriteAllText(vbFile, "Function THyp(a As Double, b As Double) As Double" & vbCrLf & "Return Math.Sqrt(a*a+b*b)" & vbCrLf & "End Function" & vbCrLf)
         IO.File.WriteAllText(vbMatrixFile, "Function TNeg(m(,) As Double) As Double(,)" & vbCrLf & "m(0, 1) = -m(0, 1)" & vbCrLf & "Return m" & vbCrLf & "End Function" & vbCrLf)
         Try
             Run("ux=[1,2,3]")
             Assert.Matches("\[ 3\.0+ +2\.0+ +1\.0+ \]", Run("tflip(ux)"))
+            Run("usq=[1,2;3,4]")
+            Assert.Matches("\[ 7\.0+ +10\.0+\s+15\.0+ +22\.0+ \]", Run("tsq(usq)"))
             Assert.Matches("ans =\s*\[ 5\.0+ \]", Run("thyp(3,4)"))
             Assert.Matches("tn =\s*\[ 1\.0+ +-2\.0+ +3\.0+ \]", Run("tn=tneg(ux)"))
             Assert.Contains("禁用的变量名称:tflip", Run("tflip=[1]"))
         Finally
             IO.File.Delete(matrixFile)
+            IO.File.Delete(lfFile)
             IO.File.Delete(vbFile)
             IO.File.Delete(vbMatrixFile)
         End Try
@@ -164,6 +172,8 @@ Public Class CommandTests
         Assert.Contains("Round函数只接受1-2个参数", Run("round(eb)"))
         Assert.Contains("变量名称必须以字母开头:1a", Run("1a=[1,2]"))
         Assert.Contains("禁用的变量名称:sk1", Run("sk1=[1]"))
+        Run("eg=[1,2,3;4,5,6]")
+        Assert.Contains("(1,4)索引超出矩阵eg的数组范围", Run("eg(1,4)"))
         Assert.Contains("文件丢失:Private.sym", Run("iloveyou"))
     End Sub
 End Class

@@ -48,6 +48,7 @@ Public Class NonlinearTests
         Assert.Contains("[ 0.36787944117144 ]", Run("integralgausslaguerre(nlg,x,1,inf)"))
         Assert.Contains("[ 2.66666666666667 ]", Run("integralgauss2(nlf,0,2)"))
         Assert.Contains("[ 2.66666666666667 ]", Run("integralcortez(nlf,x,0,2,1)"))
+        Near({1 / 3}, Run("integralgausschebyshev(nlf,0,1,1000)"), 0.000001)
         Run("nls ""sin(t)""")
         Near({2}, Run("integralcortez(nls,t,0,3.14159265358979,40)"), 0.00000000001)
         Near({2}, Run("integraldiff(nls,0,3.14159265358979,200,t)"), 0.00000000001)

@@ -119,6 +119,13 @@ Public Class PlotTests
     End Sub
 
     <Fact>
+    Public Sub ThreeDPlotMessageEndsItsLine()
+        Run("sx=[0,1;0,1]")
+        Run("sy=[0,0;1,1]")
+        Assert.EndsWith("此函数接收的参数个数必须是3的整数倍" & vbLf, Run("surf(sx,sy)").Replace(vbCr, ""))
+    End Sub
+
+    <Fact>
     Public Sub FplotErrorsGiveTheHelpMessage()
         Pairs()
         Assert.Contains("本函数使用出错.请使用help(fplot)命令进行详细查询其用法", Run("fplot(px,py,px)"))
@@ -132,6 +139,8 @@ Public Class PlotTests
         box.Select(box.Text.LastIndexOf("findword=[7]"), 8)
         Dim f As plugin.FormFind = Opens("", AddressOf Main.ToolStripMenuItem9.PerformClick)
         Assert.Equal("findword", f.findTxe)
+        ' Owned by the main window, it stays in front of it when chosen again.
+        Assert.Same(Main, f.Owner)
         f.TextBox_Find.Text = "FINDWORD"
         f.Button_Find.PerformClick()
         Assert.Equal(box.Text.LastIndexOf("findword ="), box.SelectionStart)

@@ -58,6 +58,11 @@ Public Class SpecialFunctionTests
         Run("spz=[1,3,2,4]")
         Assert.Matches("\[ 1\.0+ +1\.0+\s+1\.0+ +1\.0+ \]", Run("datapearson(spx,spy)"))
         Assert.Matches("\[ 1\.0+ +0\.80+\s+0\.80+ +1\.0+ \]", Run("dataspearman(spx,spz)"))
+        ' The median of an even count averages the two middle values; of an odd count it is the middle one.
+        Run("spw=[1,2,3,4,5,6,7,8,9,20]")
+        Run("spu=[1,2,3,4,5,6,7]")
+        Assert.Matches("\[ 5\.50+ \]", Run("dataquan(spw)"))
+        Assert.Matches("\[ 4\.0+ \]", Run("dataquan(spu)"))
     End Sub
 
     <Fact>
