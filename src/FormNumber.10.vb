@@ -702,6 +702,7 @@ Partial Public Class FormNumber
                         ' A single number has a standard deviation of 0.
                         m2(0, 0) = 0
                         L21 = 1
+                        L11 = 0
                     ElseIf Symbol1 = "eye" Then '构建单位矩阵
                         L2 = eye(L11, L11, varName, -1)
                         If L2 = -1 Then
@@ -715,6 +716,7 @@ Partial Public Class FormNumber
                         ' m1 is still the initial 1×1 array, so element (0, 0) exists.
                         m1(0, 0) = d1
                         gammaln(m1, m2, 1)
+                        L11 = 0
                     ElseIf Symbol1 = "hadamard" Then
                         If L11 < 1 Then
                             DispContant("构建Hadamard矩阵时阶数不能小于1")
@@ -749,15 +751,16 @@ Partial Public Class FormNumber
                         ' The one-argument form always builds a 4×4 matrix. The argument goes to
                         ' RandMatrix's first parameter, which must not be 0.
                         L21 = RandMatrix(d1, 4, 4, m2) '随机数
+                        L11 = 0
                     ElseIf Symbol1 = "hilbert" Then
-                        If L11 < 0 Then
+                        If L11 < 1 Then
                             DispContant("n次Hilbert方阵的n不能小于1")
                             Exit Sub
                         End If
                         Hilbert(L11, m2)
                         L21 = L11
                     ElseIf Symbol1 = "pascal" Then  '帕斯卡矩阵
-                        If L11 < 0 Then
+                        If L11 < 1 Then
                             DispContant("n阶Pascal方阵的n不能小于1")
                             Exit Sub
                         End If
@@ -776,6 +779,7 @@ Partial Public Class FormNumber
                         ' passes n instead.
                         Run_Function.ContinueFraction(d1, m2, 10)
                         L21 = 1
+                        L11 = 0
                     Else
                         L11 = -10
                     End If
@@ -1125,6 +1129,7 @@ Partial Public Class FormNumber
                             Exit Sub
                         End If
                     ElseIf Symbol1 = "eigs2" Then
+                        L21 = Math1(L2).m
                         If Run_Function.Math_Matrix_EigSym(m1, L21, CShort(d1), mm2, m2) = False Then
                             DispContant("此函数只支持求对称矩阵的特征值。")
                             Exit Sub
@@ -1262,6 +1267,7 @@ Partial Public Class FormNumber
                                 mm2(0, 0) = CDbl(mm1(1))
                                 m2 = Peaks(m1, mm2, 1)
                                 L21 = 1
+                                L11 = 0
                             ElseIf Symbol1 = "rand" Then
                                 ' The second argument sets both dimensions.
                                 L21 = RandMatrix(CDbl(mm1(0)), CShort(CDbl(mm1(1))), CShort(CDbl(mm1(1))), m2)
@@ -1288,6 +1294,7 @@ Partial Public Class FormNumber
                             ElseIf Symbol1 = "continuefraction" Then
                                 Run_Function.ContinueFraction(CDbl(mm1(0)), m2, CInt(mm1(1)))
                                 L21 = 1
+                                L11 = 0
                             Else
 
                                 L11 = -10
