@@ -199,10 +199,15 @@ Partial Public Class FormNumber
 
             End Try
         ElseIf s <> "" Then
-            Dim k2 As String = My.Computer.FileSystem.GetTempFileName() & ".txt"
-            My.Computer.FileSystem.WriteAllText(k2, s, False, Encoding.Default)
-            RunMyCode_(k2, False, Nothing)
-            My.Computer.FileSystem.DeleteFile(k2)
+            Dim k0 As String = My.Computer.FileSystem.GetTempFileName()
+            Dim k2 As String = k0 & ".txt"
+            Try
+                My.Computer.FileSystem.WriteAllText(k2, s, False, Encoding.Default)
+                RunMyCode_(k2, False, Nothing)
+            Finally
+                If My.Computer.FileSystem.FileExists(k2) Then My.Computer.FileSystem.DeleteFile(k2)
+                If My.Computer.FileSystem.FileExists(k0) Then My.Computer.FileSystem.DeleteFile(k0)
+            End Try
         End If
         RichTextBox_express.Top = RichTextBox_math1.Top
         RichTextBox_express.Left = RichTextBox_math1.Left
@@ -484,7 +489,7 @@ Partial Public Class FormNumber
         ' +infinity, so the evaluator sees a variable rather than multiplying by inf.
         k2 = New System.Text.RegularExpressions.Regex("\binf\*i\b")
         If k2.IsMatch(j) Then
-            i = PluralRunData.Length
+            i = PluralRunData.Length + 1
             ReDim Preserve Run_Function.PluralData(i)
             Run_Function.PluralData(i) = New Plural()
             Run_Function.PluralData(i).Name = "smsg"
@@ -637,7 +642,7 @@ Partial Public Class FormNumber
                 s = obj.Lines(StartLine)
                 obj.SelectionStart = FirstIndex
                 obj.SelectionLength = s.Length
-                obj.ForeColor = RichTextBox_math1.ForeColor
+                obj.SelectionColor = RichTextBox_math1.ForeColor
                 For Each m In k.Matches(s)
                     ' Positions come from obj but are coloured in RichTextBox_HighlightFunction,
                     ' so obj is expected to be that box, as in Paste_Rixh.
