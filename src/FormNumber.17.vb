@@ -202,6 +202,8 @@ Partial Public Class FormNumber
             Dim rank_ As Double = 0
             If Run_Function.Math_Matrix_Sparse_Rank(dataA, col, row, b(0), rank_) Then
                 ReDim ret(0, 0) : ret(0, 0) = rank_ : m = 1
+            Else
+                Call DispContant("运算出错.请仔细检查稀疏矩阵求秩格式是否正确.") : Exit Sub
             End If
         ElseIf IsRank = 0 Then
             Dim myret(,) As Double
