@@ -141,7 +141,7 @@ Partial Public Class FormNumber
                         DispContant("执行函数gamma(" & a.ToString & "," & (x(t1, s) * x(t1, s)).ToString & "出错")
                         Exit Sub
                     Else
-                        x(t1, s) = 1 - y
+                        x(t1, s) = If(x(t1, s) < 0, 1 + y, 1 - y)
                     End If
                 Next
             Next
@@ -581,11 +581,11 @@ Partial Public Class FormNumber
             End If
         End If
         '绕x轴旋转,y->z,yz_
-        yz_ /= Math.PI
+        yz_ *= Math.PI / 180
         '绕y轴旋转,z->x,zx_
-        zx_ /= Math.PI
+        zx_ *= Math.PI / 180
         '绕z轴旋转,x->y,xy_
-        xy_ /= Math.PI
+        xy_ *= Math.PI / 180
         If xn > 0 Then
             If yn > 0 Then
                 ' Both the row count and the element count must match, because the loops index x_
