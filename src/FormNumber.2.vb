@@ -179,8 +179,10 @@ Partial Public Class FormNumber
                         Dim m As String = Regs.Match(content).Value.Replace(Chr(13), "")
                         Dim family As FontFamily = Me.Font.FontFamily
                         For Each fa As FontFamily In System.Drawing.FontFamily.Families   '所有字体
-                            family = fa
-                            If family.Name.Replace(" ", "").ToLower = m Then Exit For
+                            If fa.Name.Replace(" ", "").ToLower = m Then
+                                family = fa
+                                Exit For
+                            End If
                         Next
                         Dim f As New Font(family, FontSize, FS)
                         SetFont(f)
