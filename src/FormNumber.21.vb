@@ -113,7 +113,7 @@ Partial Public Class FormNumber
             i -= 1
         End While
 
-        A = Run_Function.NonLinerSolve(ArryS, x, dx, "0.00001", "0.01", 100)
+        A = Run_Function.NonLinerSolve(ArryS, x, dx, epse.ToString, dxValue.ToString, Num)
         If A Is Nothing Then
             DispContant("计算出错,请仔细检查表达式是否有误!")
             Return
@@ -316,8 +316,15 @@ Partial Public Class FormNumber
                     index += 1
                     re *= index
                     M = Run_Function.Diff(M, x)
+                    If M = "" Then
+                        DispContant("计算出错,请仔细检查表达式是否有误!")
+                        Exit Sub
+                    End If
                     f = RegReplace(M, "\b" & x & "\b", x0)
-                    Run_Function.PluralRunMain(f, re2, 0)
+                    If Not Run_Function.PluralRunMain(f, re2, 0) Then
+                        DispContant("计算出错,请仔细检查表达式是否有误!")
+                        Exit Sub
+                    End If
                     If re2 <> 0 Then
                         f = re2.ToString & "/" & re.ToString
                         Run_Function.PluralRunMain(f, re2, 0)
