@@ -555,6 +555,7 @@ Partial Public Class FormNumber
                         f_ = f_ & "-" & (-t1).ToString & "*x(" & i.ToString & ")"
                     End If
                 Next
+                If ismin < 0 Then c(0, 0) = -c(0, 0)
                 f_ = f_ & "=" & c(0, 0).ToString
                 f_ = "" & vbNewLine & f_ & vbNewLine & "目标约束如下:" & vbNewLine
                 For i = 0 To m
@@ -613,12 +614,12 @@ Partial Public Class FormNumber
             Next
             '求出入基变量
             k = 0
-            ' The ratio test takes only positive ratios, so a row whose right side is 0 is never
-            ' chosen. If no row qualifies, the objective is reported unbounded.
+            ' The ratio test takes only rows with a positive entry in the entering column and a
+            ' nonnegative ratio. If no row qualifies, the objective is reported unbounded.
             For i = 1 To m + 1
-                If Not b(i, ism) = 0 Then
+                If b(i, ism) > 0 Then
                     t1 = c(i, 0) / b(i, ism)
-                    If t1 > 0 Then
+                    If t1 >= 0 Then
                         k = -1
                         Exit For
                     End If
@@ -629,12 +630,12 @@ Partial Public Class FormNumber
                 Exit Sub
             End If
             ' i still holds the row where the search above stopped, because Exit For leaves the
-            ' loop variable there. A later row replaces it only if its positive ratio c/b is
+            ' loop variable there. A later row replaces it only if its nonnegative ratio c/b is
             ' smaller.
             For t = i + 1 To m + 1
-                If Not b(t, ism) = 0 Then
+                If b(t, ism) > 0 Then
                     t2 = c(t, 0) / b(t, ism)
-                    If t2 > 0 And t2 < t1 Then
+                    If t2 >= 0 And t2 < t1 Then
                         t1 = t2
                         i = t
                     End If
