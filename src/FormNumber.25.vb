@@ -443,7 +443,7 @@ jump:
                 K11(j) = Math1(i).K1(0, j)
             Next
         Else
-            If Math1(i).K1.Length <> k Then
+            If Math1(i).m <> k Or Math1(i).K1.Length <> k Then
                 DispContant("第3、4个矩阵变量的维数不对应")
                 Exit Sub
             End If
