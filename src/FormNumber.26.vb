@@ -136,6 +136,8 @@ Partial Public Class FormNumber
                 ElseIf Type_ = 1 Then
                     DispContant("第4个误差控制参数必须不小于0")
                     Exit Sub
+                Else
+                    DispContant("误差控制参数必须不小于0")
                 End If
                 Exit Sub
             End If
@@ -146,6 +148,8 @@ Partial Public Class FormNumber
             ElseIf Type_ = 1 Then
                 DispContant("第4个误差控制参数必须不小于0")
                 Exit Sub
+            Else
+                DispContant("误差控制参数必须不小于0")
             End If
             Exit Sub
         End Try
@@ -159,6 +163,8 @@ Partial Public Class FormNumber
                 ElseIf Type_ = 1 Then
                     DispContant("第5个循环制参数不能小于1")
                     Exit Sub
+                Else
+                    DispContant("循环制参数不能小于1")
                 End If
                 Exit Sub
             End If
@@ -169,6 +175,8 @@ Partial Public Class FormNumber
             ElseIf Type_ = 1 Then
                 DispContant("第5个循环制参数不能小于1")
                 Exit Sub
+            Else
+                DispContant("循环制参数不能小于1")
             End If
             Exit Sub
         End Try
@@ -338,7 +346,7 @@ Partial Public Class FormNumber
             DispContant("错误的放大因子参数:" & a1)
             Exit Sub
         End Try
-        If a < 1 Then
+        If a <= 1 Then
             DispContant(a1 & "放大因子参数必须大于1")
             Exit Sub
         End If
@@ -554,11 +562,13 @@ Partial Public Class FormNumber
             ' Without "exit", cmd.exe keeps waiting for input, so the output stream never reaches
             ' its end and the read loop below would not finish.
             p.StandardInput.WriteLine("exit")   '执行完命令后退出命令
-            ' Output is read only after the process exits or after 10 seconds, whichever comes
-            ' first.
-            p.WaitForExit(10000)
-            While Not p.StandardOutput.EndOfStream
-                s = p.StandardOutput.ReadLine
+            ' Output is collected while the process runs; the process is stopped if it has not
+            ' exited after 10 seconds.
+            Dim output = p.StandardOutput.ReadToEndAsync()
+            If Not p.WaitForExit(10000) Then p.Kill()
+            Dim reader As New IO.StringReader(output.Result)
+            While reader.Peek() <> -1
+                s = reader.ReadLine
                 If s <> "" Then
                     index0 = s.IndexOf(">")
                     If index0 > 0 Then
@@ -575,6 +585,8 @@ Partial Public Class FormNumber
             DispContant(str)
         Catch ex As Exception
             DispContant("cmd命令执行出错")
+        Finally
+            If p IsNot Nothing Then p.Dispose()
         End Try
 
     End Sub
