@@ -28,7 +28,7 @@ Partial Public Class FormNumber
         ss = StrConvSK(f)          '去掉全角的()和+-[]等号,,,
         p1 = New Regex("//.*")
         ss = p1.Replace(ss, "")             '去掉注释
-        p1 = New Regex(" {2，}")    '2个多的空格用一个代替  
+        p1 = New Regex(" {2,}")    '2个多的空格用一个代替  
         ss = p1.Replace(ss, " ")
         p2 = New Regex(".*\= *\[[^\]]+]") '矩阵
         ss = p2.Replace(ss, AddressOf RunMyCode_Reg)
@@ -236,7 +236,7 @@ Partial Public Class FormNumber
         ' The tag is written as "<F=" until after spaces become &nbsp, so the space inside "<FONT
         ' color" is not turned into &nbsp as well.
         text = text.Replace("<F=", "<FONT color=""")
-        s = "<P style=""MARGIN:0cm 0cm 0pt;FONT-FAMILY:" & Me.RichTextBox_math1.Font.FontFamily.Name & ";" & Me.RichTextBox_math1.Font.Size.ToString & "pt;"">"
+        s = "<P style=""MARGIN:0cm 0cm 0pt;FONT-FAMILY:" & Me.RichTextBox_math1.Font.FontFamily.Name & ";FONT-SIZE:" & Me.RichTextBox_math1.Font.Size.ToString & "pt;"">"
         ' Each line feed opens a new paragraph with the editor's font family and size.
         text = s & text.Replace(vbLf, s)
         text = "<meta http-equiv=""content-type"" content=""text/html;charset=gbk""/><FONT color=""" & Me.GetHtmlColor(Me.RichTextBox_math1.ForeColor.ToArgb) & """>" & text & "</FONT>"
@@ -389,13 +389,13 @@ Partial Public Class FormNumber
             End If
         End While
         iTemp -= 1
-        If iTemp > 1 Then
+        If iTemp > 0 Then
             '消除变量列中两边相同的变量
             For i = 1 To var.Length - 2
                 temp = i + 1
-                While temp <= var.Length - 1
+                While temp <= iTemp + 1
                     If var(i) = var(temp) Then
-                        var(temp) = var(iTemp)
+                        var(temp) = var(iTemp + 1)
                         iTemp -= 1
                     Else
                         temp += 1
