@@ -98,7 +98,7 @@ Partial Public Class FormNumber
                 str2 &= "sk_f15 += sk_f15" & vbCrLf
                 str2 &= "sk_f1 += sk_f15" & vbCrLf
                 str2 &= "sk_f1 /= 12" & vbCrLf
-                str2 &= "sk_f1/=" & loop1 & vbCrLf
+                str2 &= "sk_f1 *= sk_h" & vbCrLf
                 str2 &= "Return sk_f1.ToString" & vbCrLf
                 str2 &= "End Function" & vbCrLf
             Case Else
@@ -110,15 +110,15 @@ Partial Public Class FormNumber
                 str2 &= "Private Function Main_Call(ByVal sk_f As Double, ByVal sk_a As Double, ByVal sk_h As Double, ByVal sk_LoopN As Integer, ByRef sk_erro As Double) As Double" & vbCrLf
                 str2 &= "Dim sk_x, sk_f1, sk_f2, sk_ab, sk_temp As Double" & vbCrLf
                 str2 &= "sk_ab = sk_a + sk_h" & vbCrLf
-                ' The value is √3, so the nodes sit at ±h/√3 around each centre.
+                ' The value is √3, so the nodes sit at ±h/(2√3) around each centre.
                 str2 &= "sk_temp = sk_h / 1.73205080756888" & vbCrLf
-                str2 &= "sk_x = sk_a + sk_h - sk_temp" & vbCrLf
+                str2 &= "sk_x = sk_a + (sk_h - sk_temp) / 2" & vbCrLf
                 str2 &= "sk_f1 = " & f1 & vbCrLf
-                str2 &= "sk_x = sk_a + sk_h + sk_temp" & vbCrLf
+                str2 &= "sk_x = sk_a + (sk_h + sk_temp) / 2" & vbCrLf
                 str2 &= "sk_f1 += " & f1 & vbCrLf
-                str2 &= "sk_x = sk_ab + sk_h - sk_temp" & vbCrLf
+                str2 &= "sk_x = sk_ab + (sk_h - sk_temp) / 2" & vbCrLf
                 str2 &= "sk_f2 = " & f1 & vbCrLf
-                str2 &= "sk_x = sk_ab + sk_h + sk_temp" & vbCrLf
+                str2 &= "sk_x = sk_ab + (sk_h + sk_temp) / 2" & vbCrLf
                 str2 &= "sk_f2 += " & f1 & vbCrLf
                 str2 &= "sk_f1 *= sk_h" & vbCrLf
                 str2 &= "sk_f2 *= sk_h" & vbCrLf
