@@ -34,7 +34,7 @@ Partial Public Class FormNumber
                 SymToMatrix_(str2, name_)
             Next
         End If
-        reg = New Regex("(?<=symbol{)(\n|.)+(?<=})")
+        reg = New Regex("(?<=symbol{)(\n|.)+?(?<=})")
         If reg.IsMatch(str) Then
             Dim str1 As String = reg.Match(str).Value
             Dim reg_ As New Regex("[a-z][\da-z_]* *\=.+")
@@ -575,7 +575,8 @@ Partial Public Class FormNumber
             Return str
 
         Catch ex1 As Exception
-            ' Any failure after compiling, including a missing Main, returns "" with no message.
+            ' Any failure after compiling, including a missing Main, is shown and returns "".
+            DispContant("Error:" + ex1.Message)
             Return ""
         End Try
     End Function
