@@ -160,7 +160,7 @@ Partial Public Class FormNumber
             MessageBox.Show("因为之前没有设置记录命令,因此无法查看。请先右键勾选【选项设置/其它设置/记录命令】")
             Exit Sub
         End If
-        If My.Computer.FileSystem.FileExists(History) Then
+        If My.Computer.FileSystem.FileExists(If(Button_Matrix.Enabled, HistoryPlural, History)) Then
             Dim strea As String
             Dim rebox As RichTextBox
             ' When Button_Matrix is enabled, the expression box and HistoryPlural are used.
@@ -334,7 +334,7 @@ RunFile:
                                 Process.Start(str1)
 
                             Catch ex As Exception
-
+                                MessageBox.Show(ex.Message, "打开出错")
                             End Try
                             Exit Sub
                         End If
