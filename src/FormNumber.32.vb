@@ -15,9 +15,9 @@ Partial Public Class FormNumber
     Public Function SaveAsExcelFile(ByVal SaveFileName As String, ByRef MathIndex() As Integer, ByRef SymIndex() As Integer, _
                                     ByRef PluralIndex() As Integer) As Boolean
 
+        Dim xlApp As Object = Nothing
+        Dim xlBook As Object = Nothing
         Try
-            Dim xlApp As Object
-            Dim xlBook As Object
             xlApp = CreateObject("Excel.Application")
             xlBook = xlApp.Workbooks.Add()
             Dim xlSheet As Object
@@ -90,6 +90,12 @@ Partial Public Class FormNumber
             Return True
         Catch ex As Exception
             DispContant("Excel操作出错:" & ex.Message & vbCrLf)
+            Try
+                If xlBook IsNot Nothing Then xlBook.Close(False)
+                If xlApp IsNot Nothing Then xlApp.Quit()
+            Catch
+            End Try
+            xlApp = Nothing
             Return False
         End Try
 
