@@ -446,6 +446,7 @@ Partial Public Class FormNumber
                     Math_M.K1(I_, j) = image_class.GetPixel(j, I_).ToArgb
                 Next
             Next
+            image_class.Dispose()
             显示矩阵(Math_M.K1, Math_M.m, Math_index)
         Else
             Dim image_class As Bitmap
@@ -560,7 +561,6 @@ Partial Public Class FormNumber
             End Try
 
         End If
-        Type_ = 1
 
         ' Type_ 1 adds, 2 subtracts, 3 multiplies and anything else divides. Dividing a Double by
         ' zero gives Infinity or NaN rather than an error.
@@ -635,7 +635,11 @@ Partial Public Class FormNumber
                 Next
             End If
         End If
-
+        If mat1 IsNot Nothing AndAlso mat2 IsNot Nothing Then Exit Sub
+        i = MathIndex(Name_)
+        Math1(i).m = m + 1
+        Math1(i).K1 = K1
+        显示矩阵(K1, m + 1, i)
 
     End Sub
 
@@ -653,10 +657,10 @@ Partial Public Class FormNumber
 
         Try
             ' The text is converted to Integer, and a non-numeric value reports an error. Values
-            ' below 1 fall back to 6 places, and values above 16 are capped at 16.
+            ' below 1 fall back to 6 places, and values above 15 are capped at 15.
             I_ = n
             If I_ < 1 Then I_ = 6 : GoTo skip
-            If I_ > 16 Then I_ = 16
+            If I_ > 15 Then I_ = 15
         Catch ex As Exception
             DispContant("第2个参数无法识别")
             Exit Sub
