@@ -296,6 +296,7 @@ Partial Public Class FormNumber
         ' With a single variable, every per-variable argument must be a single value; nothing is
         ' broadcast.
         If n = 1 Then
+            If ArrayX0(0) = "" Then ArrayX0(0) = (RAN.NextDouble * 100).ToString()
             If ArrayX0.Length <> 1 Then
                 DispContant("第2、3个参数不对应")
                 Exit Sub
