@@ -307,10 +307,10 @@ Partial Public Class FormNumber
                 For n = 0 To b_m
                     iv = a(index, n) * b(index, n)
                     sum_ += a(index, n) * iv
-                    avg += iv * iv
+                    avg += iv
                 Next n
             Next index
-            sum_ -= avg
+            sum_ -= avg * avg
         End If
         Return sum_
     End Function
