@@ -118,11 +118,11 @@ Partial Public Class FormNumber
         Dim shortindex As Integer = GetSymIndex(f)
         If shortindex <> -1 Then
             f = SymsMath(1, shortindex)
-            f = Aitken_Call(f, x, x0, ero, n)
-            If f <> "" Then
-                RunComment3(f, retname)
-                Exit Sub
-            End If
+        End If
+        f = Aitken_Call(f, x, x0, ero, n)
+        If f <> "" Then
+            RunComment3(f, retname)
+            Exit Sub
         End If
         DispContant("函数执行出错。请查看参数是否设置错误" & ChrW(13) & ChrW(10))
     End Sub
