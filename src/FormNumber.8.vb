@@ -919,9 +919,11 @@ Partial Public Class FormNumber
         ReDim ret(0, n)
         '=======================================================================================================================
         n = k1.Length
+        n0 = ret.Length
         Do While n > 0
             n = n - 1
-            ret(0, n) += k1(0, n)
+            n0 = n0 - 1
+            ret(0, n0) += k1(0, n)
         Loop
         ' k2 is aligned from the right end, so its constant term meets the last column. For
         ' example 1 0 1 0 plus 2 5 gives 1 0 3 5. The return value is the longer length.
