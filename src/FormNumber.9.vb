@@ -323,12 +323,14 @@ Partial Public Class FormNumber
                 ' function call. A minus next to a bracket is treated as an expression.
                 If reg1.IsMatch(Str2) = True And Str2.IndexOf(",") = -1 Then  '执行命令3
                     执行命令3(str1, e)
+                    Exit Sub
                 ElseIf Str2.IndexOf(",") <> -1 Or Str2.IndexOf("-") = -1 Then '执行命令2 
 
                     执行命令2(str1, e)
                 ElseIf Str2.IndexOf("-(") <> -1 Or Str2.IndexOf(")-") <> -1 Then
                     '表达式输入模式
                     执行命令3(str1, e)
+                    Exit Sub
                 Else                                                          '执行命令2
                     执行命令2(str1, e)
                 End If
@@ -494,7 +496,7 @@ Partial Public Class FormNumber
         Dim m, n As Integer
         m = v1.Length - 1 'i 为行，j为列
         ' The column count is taken from the first row. Extra values in later rows are ignored. A
-        ' shorter row throws, and the method exits without storing anything.
+        ' shorter row throws, and the method reports the error without storing anything.
         n = v2.Length - 1
         ' A trailing space leaves an empty last field, which is not counted as a column.
         If v2(n) = "" Then n = n - 1
@@ -508,6 +510,7 @@ Partial Public Class FormNumber
                 Next
             Next
         Catch ex As Exception
+            DispContant("数据有误")
             Exit Sub
         End Try
         '进行赋值处理
@@ -672,11 +675,11 @@ Partial Public Class FormNumber
                     DispContant("数据有误" & vbCrLf)
                     Exit Sub
                 End If
-                ' Element count minus one, rounded by CInt. For 1:0.5:3 this gives 4, producing 1,
-                ' 1.5, 2, 2.5, 3. With a zero step the quotient is not finite, CInt throws, and
-                ' the Catch reports the error. A step pointing away from b gives a negative count,
+                ' Element count minus one, rounded down so b is not passed. For 1:0.5:3 this gives
+                ' 4, producing 1, 1.5, 2, 2.5, 3. With a zero step the division throws, and the
+                ' Catch reports the error. A step pointing away from b gives a negative count,
                 ' and the first store throws.
-                I1 = CInt((vs1(2) - vs1(0)) / vs1(1))
+                I1 = CInt(Math.Floor((CDec(vs1(2)) - CDec(vs1(0))) / CDec(vs1(1))))
 
                 Dim vs2(0, I1) As Double
                 vs2(0, 0) = vs1(0)
