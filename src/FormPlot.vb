@@ -253,6 +253,7 @@ P:
             j = CInt(sf.Width)
             If j > y_Length Then y_Length = j
         Next
+        G.Dispose()
         ShowMouse = False
         Label_showpoint.Hide()
         If PolorCoor Then ToolStripMenuItem3.Visible = False '极坐标不可编辑横轴
@@ -504,7 +505,7 @@ P:
                 ' pen gives 10 px dashes and gaps. Any error leaves the pen unchanged.
                 t = InputBox("请在文本框里输入2n个正整数[1-30],相邻数据以逗号分隔,其中奇数项代表短划线长度（像素），偶数项代表空白区域长度(像素)", "自定义线形")
                 Try
-                    t.Replace(" ", "")
+                    t = t.Replace(" ", "")
                     If t <> "" Then
                         Dim s1() As String = t.Split(","c)
                         If s1.Length Mod 2 <> 0 Then
@@ -580,7 +581,7 @@ P:
         ' stretched until the next call.
         Dim BitMap As New Bitmap(PictureBox_Plot.Width, PictureBox_Plot.Height) 'PictureBox_Plot画布
         Dim G As Graphics = Graphics.FromImage(BitMap)
-        Dim Pn As Pen
+        Dim Pn As Pen = Nothing
         ' This local Point1 hides the class field of the same name, so marker drawing never
         ' touches the selection corner.
         Dim Point1 As Point
@@ -671,6 +672,7 @@ P:
                     G.DrawPolygon(pensFill(i), p_aab)
                 End If
             ElseIf PointType(i) = 8 Then '加号
+                If Pn IsNot Nothing Then Pn.Dispose()
                 Pn = New Pen(PointBrush(i), pens(i).Width)
                 p_aab(0).X = CInt(Point_Lefted + 15 - (pens(i).Width + 2)) : p_aab(1).X = CInt(Point_Lefted + 15 + (pens(i).Width + 2))
                 p_aab(0).Y = Point_topped : p_aab(1).Y = Point_topped
@@ -679,6 +681,7 @@ P:
                 p_aab(0).Y = CInt(Point_topped - (pens(i).Width + 2)) : p_aab(1).Y = CInt(Point_topped + (pens(i).Width + 2))
                 G.DrawLine(Pn, p_aab(0), p_aab(1))
             ElseIf PointType(i) = 9 Then '乘号
+                If Pn IsNot Nothing Then Pn.Dispose()
                 Pn = New Pen(PointBrush(i), pens(i).Width)
                 p_aab(0).X = CInt(Point_Lefted + 15 - (pens(i).Width + 2)) : p_aab(1).X = CInt(Point_Lefted + 15 + (pens(i).Width + 2))
                 p_aab(0).Y = CInt(Point_topped + (pens(i).Width + 2)) : p_aab(1).Y = CInt(Point_topped - (pens(i).Width + 2))
@@ -779,6 +782,7 @@ P:
                 ' Polar curves are drawn straight onto the outer bitmap, because BitIn is only
                 ' copied across in the Cartesian case. From here on GIn is G for every remaining
                 ' curve as well.
+                If GIn IsNot G Then GIn.Dispose()
                 GIn = G
             Else
                 For i = 0 To m
@@ -1007,6 +1011,7 @@ P:
                         End While
                     End If
                 ElseIf PointType(t1) = 8 Then
+                    If Pn IsNot Nothing Then Pn.Dispose()
                     Pn = New Pen(PointBrush(t1), pens(t1).Width) : n = CInt(pens(t1).Width + 2)
                     While t2 > 0
                         t2 -= 1
@@ -1019,6 +1024,7 @@ P:
                         End If
                     End While
                 ElseIf PointType(t1) = 9 Then
+                    If Pn IsNot Nothing Then Pn.Dispose()
                     Pn = New Pen(PointBrush(t1), pens(t1).Width) : n = CInt(pens(t1).Width + 2)
                     While t2 > 0
                         t2 -= 1
@@ -1076,7 +1082,8 @@ P:
             LeftTopValue = 1 * FromBottom / n
             RightBottomValue = 0
             If IsGrids Then '画网格
-                Pn = New Pen(New SolidBrush(Color.FromArgb(0, 0, 0)), 1)
+                If Pn IsNot Nothing Then Pn.Dispose()
+                Pn = New Pen(Color.FromArgb(0, 0, 0), 1)
                 Pn.DashStyle = Drawing2D.DashStyle.Custom
                 Pn.DashPattern = New Single() {1, 2}
                 For i = 1 To n
@@ -1138,9 +1145,14 @@ P:
             G.TranslateTransform(5, CSng(height_Out + bb \ 2))
             G.RotateTransform(270)
             G.DrawImage(B, 0, 0, bb, aa)
+            GD.Dispose()
+            B.Dispose()
+            If Pn IsNot Nothing Then Pn.Dispose()
+            If GIn IsNot G Then GIn.Dispose()
+            BitIn.Dispose()
+            G.Dispose()
 
-
-            PictureBox_Plot.Image = BitMap
+            SetPlotImage(BitMap)
             Exit Sub
 
         End If
@@ -1198,7 +1210,8 @@ P:
         '画网格
         sFlags.Alignment = StringAlignment.Center
         If IsGrids Then
-            Pn = New Pen(New SolidBrush(Color.FromArgb(0, 0, 0)), 1)
+            If Pn IsNot Nothing Then Pn.Dispose()
+            Pn = New Pen(Color.FromArgb(0, 0, 0), 1)
             Pn.DashStyle = Drawing2D.DashStyle.Custom
             Pn.DashPattern = New Single() {1, 2}
             t3 = y_Location(0)
@@ -1243,7 +1256,19 @@ P:
         G.TranslateTransform(20, CSng(t1 + n \ 2))
         G.RotateTransform(270)
         G.DrawImage(BitYName, 0, 0, n, m)
-        PictureBox_Plot.Image = BitMap
+        DB.Dispose()
+        BitYName.Dispose()
+        If Pn IsNot Nothing Then Pn.Dispose()
+        GIn.Dispose()
+        BitIn.Dispose()
+        G.Dispose()
+        SetPlotImage(BitMap)
+    End Sub
+
+    Private Sub SetPlotImage(ByVal NewImage As Image)
+        Dim OldImage As Image = PictureBox_Plot.Image
+        PictureBox_Plot.Image = NewImage
+        If OldImage IsNot Nothing AndAlso OldImage IsNot NewImage AndAlso OldImage IsNot BitImage Then OldImage.Dispose()
     End Sub
 
     ''' <summary>
@@ -1279,6 +1304,7 @@ P:
                 n = CInt(G.MeasureString(item, Me.Font).Width)
                 If n > CurveNameLength Then CurveNameLength = n
             Next
+            G.Dispose()
             Plot() '重新绘出图像
         End If
         TopMost = m
@@ -1411,7 +1437,8 @@ P:
                     G.DrawLine(Drawing.Pens.Blue, Point1.X, e.Y, e.X, e.Y)
                     G.DrawLine(Drawing.Pens.Blue, Point1.X, Point1.Y, e.X, Point1.Y)
                 End If
-                PictureBox_Plot.Image = BitMap
+                G.Dispose()
+                SetPlotImage(BitMap)
             End If
         End If
     End Sub
@@ -1593,7 +1620,7 @@ P:
         ' The default step comes from the first two labels, so yk needs at least two numeric
         ' labels. y_Length is recomputed because y labels set the left margin; the x handlers skip
         ' this.
-        Dim s As String = InputBox("输入每个刻度的间隔值", "间隔", CStr(CDbl(yk(1)) - CDbl(yk(0))))
+        Dim s As String = InputBox("输入每个刻度的间隔值", "间隔", CStr(If(y_Value.Length > 1, y_Value(1) - y_Value(0), 0)))
         Dim aa As Double = 0
         Try
             aa = CDbl(s)
@@ -1611,6 +1638,7 @@ P:
                 i = CInt(G.MeasureString(item, Me.Font).Width)
                 If i > y_Length Then y_Length = i
             Next
+            G.Dispose()
             Plot()
         End If
         TopMost = m
@@ -1631,7 +1659,7 @@ P:
         TopMost = m
         ' The start must be at or below Min_y, otherwise nothing changes; a start of 0 falls back
         ' to automatic placement.
-        If SetCoordinateObj(Max_Y, Min_y, y_Value, yk, CDbl(yk(1)) - CDbl(yk(0)), aa) Then
+        If SetCoordinateObj(Max_Y, Min_y, y_Value, yk, If(y_Value.Length > 1, y_Value(1) - y_Value(0), 0), aa) Then
             y_Length = 0
             Dim G As Graphics = PictureBox_Plot.CreateGraphics
             Dim i As Integer
@@ -1639,6 +1667,7 @@ P:
                 i = CInt(G.MeasureString(item, Me.Font).Width)
                 If i > y_Length Then y_Length = i
             Next
+            G.Dispose()
             Plot()
         End If
     End Sub
@@ -1669,6 +1698,7 @@ P:
             Dim n As Integer = CInt(G.MeasureString(yk(i), Me.Font).Width)
             If n > y_Length Then y_Length = n
         End While
+        G.Dispose()
         Plot()
 P:      TopMost = m
     End Sub
@@ -1676,7 +1706,7 @@ P:      TopMost = m
     Private Sub 间距ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 间距ToolStripMenuItem1.Click
         Dim m As Boolean = TopMost
         TopMost = False
-        Dim s As String = InputBox("输入每个刻度的间隔值", "间隔", CStr(CDbl(xk(1)) - CDbl(xk(0))))
+        Dim s As String = InputBox("输入每个刻度的间隔值", "间隔", CStr(If(x_Value.Length > 1, x_Value(1) - x_Value(0), 0)))
         Dim aa As Double = 0
         Try
             aa = CDbl(s)
@@ -1704,7 +1734,7 @@ P:      TopMost = m
             Exit Sub
         End Try
         TopMost = m
-        If SetCoordinateObj(Max_X, Min_x, x_Value, xk, CDbl(xk(1)) - CDbl(xk(0)), aa) Then
+        If SetCoordinateObj(Max_X, Min_x, x_Value, xk, If(x_Value.Length > 1, x_Value(1) - x_Value(0), 0), aa) Then
 
             Plot()
         End If
