@@ -28,7 +28,7 @@ Public Class FormPlot3D
     '绘制数据
     Public DrawType(0) As Integer
     ''' <summary>
-    ''' 0 means no marker, 1 to 9 are marker shapes in menu order, and 10 marks every point.
+    ''' 0 means no marker, 1 to 9 are marker shapes, and 10 marks every point.
     ''' </summary>
     Public DrawCurvePointType(0) As Integer
     Public DrawObjNameLength As Integer, TitleHeight As Integer
@@ -374,12 +374,11 @@ Public Class FormPlot3D
                     End While
                     If Not DrawCurveIsHide(g3) Then
                         If DrawCurveIsCurve(g3) Then
-                            ' DrawCurve draws a smooth spline through the points. DrawPolygon
-                            ' joins them with straight lines and also closes back to the first
-                            ' point.
+                            ' DrawCurve draws a smooth spline through the points. DrawLines
+                            ' joins them with straight lines.
                             pg2.DrawCurve(DrawCurvePen(g3), M2)
                         Else
-                            pg2.DrawPolygon(DrawCurvePen(g3), M2)
+                            pg2.DrawLines(DrawCurvePen(g3), M2)
                         End If
                     End If
                     '显示数据点
@@ -599,7 +598,12 @@ Public Class FormPlot3D
             pg.DrawString(DrawTitle, DrawTitleFont, DrawTitleColor, c3, 2, sf)
         End If
         '显示结果
+        pg2.Dispose()
+        Plot3DPicture.Dispose()
+        pg.Dispose()
+        Dim oldImage As Image = PictureBox_3D.Image
         PictureBox_3D.Image = Plot3DBMP
+        If oldImage IsNot Nothing Then oldImage.Dispose()
     End Sub
 
     '画一个三角形,(x1,y1)和z1与z2和z3比较后最大的那个位置,(x2,y2)和z2与z1和z3之间比较小的数据,(x3,y3)和z3与z1和z2之间
@@ -672,7 +676,9 @@ Public Class FormPlot3D
             ' Row 1 holds 0 to 255, so lines run from red at the lowest level towards blue at the
             ' highest.
             cv = P_Contour.K1(1, l)
-            g.DrawLine(New Pen(Color.FromArgb(255 - cv, 50, cv)), C, D, E, F)
+            Using cp As New Pen(Color.FromArgb(255 - cv, 50, cv))
+                g.DrawLine(cp, C, D, E, F)
+            End Using
             l += 1
         End While
     End Sub
@@ -847,7 +853,7 @@ Public Class FormPlot3D
                 ' Curve objects with more than 5000 values start with the line hidden and circle
                 ' markers, which are thinned when drawn.
                 If (Matrix_X(c).K1.Length > 5000 AndAlso DrawType(c) = 0) Then
-                    DrawCurveIsHide(c) = True : DrawCurvePointType(c) = 1 : Menu3.Enabled = Me.Enabled
+                    DrawCurveIsHide(c) = True : DrawCurvePointType(c) = 1 : Menu3.Enabled = False
                 End If
 
                 AddHandler Menu3.Click, AddressOf DrawCurvePointTypeFunction
@@ -925,6 +931,7 @@ Public Class FormPlot3D
                 AddHandler Menu3.Click, AddressOf ContoursNumber
             End If
         Next
+        g.Dispose()
         ' The legend width is the widest name plus 40 px for the swatch and gap.
         DrawObjNameLength = 40 + c2
         TitleHeight = 25
@@ -1047,6 +1054,7 @@ Public Class FormPlot3D
                 tw2 = g.MeasureString(DrawObjName(k), DrawObjFont(k)).Width
                 If tw2 > tw Then tw = tw2
             End While
+            g.Dispose()
             DrawObjNameLength = 40 + tw
             Plot3D()
         End If
@@ -1091,6 +1099,7 @@ Public Class FormPlot3D
                     t4 = t2.Length
                     If t4 Mod 2 <> 0 Then
                         MessageBox.Show("数据个数不是偶数个")
+                        Me.TopMost = t
                         Exit Sub
                     End If
                     t4 = t4 - 1
@@ -1099,6 +1108,7 @@ Public Class FormPlot3D
                         t3(t4) = CInt(t2(t4))
                         If t3(t4) < 1 Or t3(t4) > 30 Then
                             MessageBox.Show("数据范围有误")
+                            Me.TopMost = t
                             Exit Sub
                         Else
                             t4 = t4 - 1
@@ -1173,8 +1183,8 @@ Public Class FormPlot3D
             b2.Enabled = True
         Next
         sender.Enabled = False
-        ' Codes follow the menu order 0 to 9. The last item, 原始数据, gives 10, which marks every
-        ' point.
+        ' Codes follow the menu order 0 to 6, then the down, left and right triangles give 9, 7
+        ' and 8. The last item, 原始数据, gives 10, which marks every point.
         If sender.Text = "无" Then
             DrawCurvePointType(k) = 0
         ElseIf sender.Text = "圆" Then
@@ -1190,11 +1200,11 @@ Public Class FormPlot3D
         ElseIf sender.Text = "三角形(上)" Then
             DrawCurvePointType(k) = 6
         ElseIf sender.Text = "三角形(下)" Then
-            DrawCurvePointType(k) = 7
-        ElseIf sender.Text = "三角形(左)" Then
-            DrawCurvePointType(k) = 8
-        ElseIf sender.Text = "三角形(右)" Then
             DrawCurvePointType(k) = 9
+        ElseIf sender.Text = "三角形(左)" Then
+            DrawCurvePointType(k) = 7
+        ElseIf sender.Text = "三角形(右)" Then
+            DrawCurvePointType(k) = 8
         Else
             DrawCurvePointType(k) = 10
         End If
@@ -1236,7 +1246,11 @@ Public Class FormPlot3D
         End If
 
         ' Flipping the sign switches between curve and surface and keeps the surface flags.
+        ' A type of 0 has no stored surface flags, so turning the curve off gives cloud fill alone.
         DrawType(k) = -DrawType(k)
+        If DrawType(k) = 0 AndAlso sender.Text = "开启" Then
+            DrawType(k) = 1
+        End If
         SetObjColor(k)
         Plot3D()
     End Sub
@@ -1320,7 +1334,11 @@ Public Class FormPlot3D
             sender.Text = "关闭"
             a = -a
             If a Mod 2 <> 1 Then
-                DrawType(k) += 1
+                If DrawType(k) < 0 Then
+                    DrawType(k) -= 1
+                Else
+                    DrawType(k) += 1
+                End If
             End If
             SetObjColor(k)
             Plot3D()
@@ -1510,6 +1528,7 @@ Public Class FormPlot3D
             If Not DrawTitle = "" Then
                 g = PictureBox_3D.CreateGraphics
                 TitleHeight = g.MeasureString("s", f.Font).Height + 10
+                g.Dispose()
                 Plot3D()
             Else
                 TitleHeight = 25
@@ -1751,6 +1770,7 @@ Public Class FormPlot3D
             Try
                 Dim i, j, k As Integer, s As String
                 k = 0
+                My.Computer.FileSystem.WriteAllText(f.FileName, "", False)
                 While k <= Matrix_X.Length - 1
                     s = "//对象" + k.ToString + vbNewLine
                     P_Matrix_X = Matrix_X(k) : P_matrix_Y = Matrix_Y(k) : P_matrix_Z = Matrix_Z(k)
@@ -1807,7 +1827,7 @@ Public Class FormPlot3D
                     Next
                     s += "};" + vbNewLine + vbNewLine
                     ' Written with append True after each object, so objects follow one another.
-                    ' Text already in a chosen existing file is kept ahead of them.
+                    ' Text already in a chosen existing file is cleared before the first object.
                     My.Computer.FileSystem.WriteAllText(f.FileName, s, True)
                     k += 1
                 End While
