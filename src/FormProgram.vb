@@ -56,6 +56,7 @@ Public Class FormProgram
             temp = reg2.Match(temp).Value
             Try
                 temp = temp.Replace(vbCrLf, "")
+                If temp = "" Then temp = "(?i)'.+|\b[a-z][a-z\d_]* *\("
                 RegGreen = New Regex(temp)
             Catch ex As Exception
                 ' Built-in pattern: a ' comment to the end of the line, or an identifier followed
@@ -130,6 +131,7 @@ Public Class FormProgram
             IsPop = -1 '屏蔽事件
             RichTextBox_Code.Rtf = RichTextBox_HighlightFunction.Rtf
             IsPop = 0
+            RichTextBox_Code.SelectionStart = a2
             Exit Sub
 Line_Simple:
             IsPop = -1
@@ -276,10 +278,10 @@ Line_Simple:
         ' This runs after spaces became &nbsp because "<FONT color=" itself contains a space. The
         ' short "<F=" marker keeps the inserted tags free of spaces until now.
         temp = temp.Replace("<F=", "<FONT color=""")
-        Dim str As String = "<P style=""MARGIN:0cm 0cm 0pt;FONT-FAMILY:" & RichTextBox_Code.Font.FontFamily.Name & ";" & RichTextBox_Code.Font.Size.ToString & "pt;"">"
+        Dim str As String = "<P style=""MARGIN:0cm 0cm 0pt;FONT-FAMILY:" & RichTextBox_Code.Font.FontFamily.Name & ";FONT-SIZE:" & RichTextBox_Code.Font.Size.ToString & "pt;"">"
         temp = str & temp.Replace(vbLf, str)
         '解决空白行没有背景
-        str = "<P style=""MARGIN:0cm 0cm 0pt;FONT-FAMILY:" & RichTextBox_Code.Font.FontFamily.Name & ";" & RichTextBox_Code.Font.Size.ToString & "pt;"">"
+        str = "<P style=""MARGIN:0cm 0cm 0pt;FONT-FAMILY:" & RichTextBox_Code.Font.FontFamily.Name & ";FONT-SIZE:" & RichTextBox_Code.Font.Size.ToString & "pt;"">"
         temp = str & temp.Replace(vbLf, temp)
         temp = "<meta http-equiv=""content-type"" content=""text/html;charset=gbk""/>" & "<FONT color=""" & My.Forms.FormNumber.GetHtmlColor(RichTextBox_Code.ForeColor.ToArgb) & """>" & temp & "</FONT>"
         My.Computer.FileSystem.WriteAllText(FileName, temp, False, System.Text.Encoding.Default)
@@ -683,7 +685,7 @@ skipa:
                 a &= "出错:" & error1 : GoTo skipa
             End If
             Dim a2 As String = ""
-            Dim ass As System.Reflection.Assembly = results.CompiledAssembly
+            Dim ass As System.Reflection.Assembly = System.Reflection.Assembly.Load(IO.File.ReadAllBytes(SFD1.FileName))
             ' The built file is also loaded here and its Main run once in this process, so
             ' building executes the entry call just as a test does.
             ass.GetType("Test").GetMethod("Main").Invoke(Nothing, Nothing)
