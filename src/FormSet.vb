@@ -39,9 +39,9 @@ Public Class FormSet
         For i = 1 To 72
             ComboBox_FontSize.Items.Add(i.ToString())
         Next
-        ' Size is a Single rounded to an index, so 10.5pt gives 9.5, which rounds to 10 and shows
-        ' as "11". Sizes above 72 give an index out of range and throw.
-        ComboBox_FontSize.SelectedIndex = font1.Size - 1
+        ' Size is a Single; its whole part picks the entry, so 10.5pt shows as "10". Sizes above
+        ' 72 show as "72".
+        ComboBox_FontSize.SelectedIndex = Math.Min(CInt(Math.Floor(font1.Size)), 72) - 1
 
         If font1.Italic Then
             If font1.Bold Then
@@ -72,9 +72,11 @@ Public Class FormSet
         Me.TopMost = FormNumber.TopMost
         CheckBox_WindowTopMax.Checked = Me.TopMost
         If FormNumber.History <> "" Then
-            ' This raises CheckBox_History_CheckedChanged, so each opening of this form while
-            ' logging is on appends a new timestamp line to both history files.
+            ' CheckBox_History_CheckedChanged is detached meanwhile, so opening this form while
+            ' logging is on leaves the history files and their paths as they are.
+            RemoveHandler CheckBox_History.CheckedChanged, AddressOf CheckBox_History_CheckedChanged
             CheckBox_History.Checked = True
+            AddHandler CheckBox_History.CheckedChanged, AddressOf CheckBox_History_CheckedChanged
         End If
         CheckBox_Key.Checked = FormNumber.Panel_Key.Visible
         CheckBox_Wordwap.Checked = FormNumber.RichTextBox_math1.WordWrap
@@ -209,7 +211,8 @@ Public Class FormSet
             ' Each session mark is a new line starting with "//", then the time as year/month/day
             ' hour:minute:second with no zero padding.
             Dim s As String = vbCrLf & "//"
-            s = s & Now.Year.ToString() & "/" & Now.Month.ToString() & "/" & Now.Day.ToString() & " " & Now.Hour.ToString() & ":" & Now.Minute.ToString() & ":" & Now.Second.ToString()
+            Dim t As DateTime = Now
+            s = s & t.Year.ToString() & "/" & t.Month.ToString() & "/" & t.Day.ToString() & " " & t.Hour.ToString() & ":" & t.Minute.ToString() & ":" & t.Second.ToString()
             My.Computer.FileSystem.WriteAllText(FormNumber.History, s, True)
             My.Computer.FileSystem.WriteAllText(FormNumber.HistoryPlural, s, True)
         Else
