@@ -119,6 +119,8 @@ Public Class CommandTests
         options.CheckBox_History.Checked = True
         Try
             Run("hy=eye(1)")
+            Run("hz=2*(1+1)")
+            Assert.Single(Text.RegularExpressions.Regex.Matches(IO.File.ReadAllText(IO.Path.Combine(Calculator, "HistoryMatrix.sk")), "hz="))
             Main.查看ToolStripMenuItem.PerformClick()
             Assert.Contains("hy=eye(1)", box.Text)
             Assert.True(IO.File.Exists(IO.Path.Combine(Calculator, "HistoryPlural.sk")))
@@ -170,6 +172,7 @@ Public Class CommandTests
     Public Sub ErrorPaths()
         Run("eb=[1.5,2.5]")
         Assert.Contains("Round函数只接受1-2个参数", Run("round(eb)"))
+        Assert.Matches("\[ 1\.50+ +2\.50+ \]", Run("round(eb,16)"))
         Assert.Contains("变量名称必须以字母开头:1a", Run("1a=[1,2]"))
         Assert.Contains("禁用的变量名称:sk1", Run("sk1=[1]"))
         Run("eg=[1,2,3;4,5,6]")

@@ -9,6 +9,8 @@ Public Class ExpressionTests
         Run("exb=[1,3;2,4]")
         Assert.Matches("exd =\s*\[ 1\.0+ +2\.50+\s+2\.50+ +4\.0+ \]", Run("exd=(exa+exb)/2"))
         Assert.Contains("[ 0.90000000000000 ]", Run("exn=-2^2+10/4*2-1e-1"))
+        ' A step that does not divide the span stops before the end.
+        Assert.Matches("exg =\s*\[ 1\.0+ +1\.70+ +2\.40+ \]", Run("exg=1:0.7:3"))
     End Sub
 
     <Fact>

@@ -188,6 +188,7 @@ Public Class LinearAlgebraTests
         Same({0, 1, 0, -1}, Run("eig(ler)"))
         Same({3, 1}, Run("eigs(lew)"))
         Same({root, root, root, -root}, Run("eigs2(lew)"))
+        Same({root, root, root, -root}, Run("eigs2(lew,10)"))
         Same({root, root}, Run("eigtor(lew,3)"))
         Assert.Contains("你给的值不是此矩阵的特征值", Run("eigtor(lew,2)"))
         ' The companion matrix polyroot builds has a spurious zero eigenvalue, which the descending

@@ -53,6 +53,9 @@ Public Class NonlinearTests
         Near({2}, Run("integralcortez(nls,t,0,3.14159265358979,40)"), 0.00000000001)
         Near({2}, Run("integraldiff(nls,0,3.14159265358979,200,t)"), 0.00000000001)
         Near({2}, Run("integralgauss2(nls,t,0,3.14159265358979)"), 0.00000000000001)
+        Run("nli ""x""")
+        Near({2}, Run("integralgaussadapt(nli,0,2)"), 0.00000000000001)
+        Near({2}, Run("integralgausslobatto(nli,0,2)"), 0.00000000000001)
     End Sub
 
     <Fact>
@@ -99,6 +102,9 @@ Public Class NonlinearTests
         ' x² + y² subject to x + y - 1 ≥ 0.
         Run("nlh ""x^2+y^2""") : Run("nlc ""x+y-1""")
         Near({0.5, 0.5}, Run("nlinprog(nlh,nlc,nlov)"), 0.00001)
+        ' Minimising -3x-2y under x+y <= 4, x+3y <= 6 reports the minimum itself.
+        Run("nla=[1,1;1,3]") : Run("nlb=[4;6]") : Run("nlm=[-3,-2]") : Run("nlt=[-1;-1]")
+        Assert.Contains("min(f)=0-3*x(0)-2*x(1)=-12", Run("linprog(nla,nlb,nlm,nlt,-1)"))
     End Sub
 
     <Fact>

@@ -6,6 +6,7 @@ Public Class PolyTests
         Run("pp=[1,-3,2]") : Run("pq=[1,-1]")
         Assert.Contains("pp/pq=x-2", Run("polydiv(pp,pq)"))
         Assert.Contains("pp*pq=x^3-4*x^2+5*x-2", Run("polymul(pp,pq)"))
+        Assert.Contains("pq+pp=x^2-2*x+1", Run("polyadd(pq,pp)"))
         Assert.Contains("pp%pq=0", Run("polymod(pp,pq)"))
         Assert.Contains("(pp,pq)=x-1", Run("polyfactors(pp,pq)"))
         Assert.Matches("ans =\s*\[ 1\.0+ \]", Run("polysturm(pp,1.5)"))

@@ -14,6 +14,7 @@ Public Class SpecialFunctionTests
         Assert.Contains("[ 0.84270079294971 ]", Run("erf(1)"))
         Run("sfneg=[-1]")
         Assert.Contains("[-0.84270079294971 ]", Run("erf(sfneg)"))
+        Assert.Contains("[ 1.84270079294971 ]", Run("erfc(sfneg)"))
         Assert.Contains("[ 0.53807950691276 ]", Run("dawson(1)"))
         Assert.Contains("[ 0.76519768655796 ]", Run("bessel(0,1)"))
         Assert.Contains("[ 1.64493406684823 ]", Run("zeta(2)"))
@@ -63,6 +64,8 @@ Public Class SpecialFunctionTests
         Run("spu=[1,2,3,4,5,6,7]")
         Assert.Matches("\[ 5\.50+ \]", Run("dataquan(spw)"))
         Assert.Matches("\[ 4\.0+ \]", Run("dataquan(spu)"))
+        Run("spv=[1,2]") : Run("spq=[0.5,0.5]")
+        Assert.Matches("\[ 0\.250+ \]", Run("var(spv,spq)"))
     End Sub
 
     <Fact>
