@@ -1,4 +1,4 @@
-''' <summary>The big-number commands (issue 8), typed into the matrix console.</summary>
+''' <summary>The big-number commands, typed into the matrix console.</summary>
 Public Class BigNumberTests
 
     <Fact>

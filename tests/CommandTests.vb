@@ -1,5 +1,5 @@
 ''' <summary>
-''' FormNumber's own commands and menus (issue 12), typed into the matrix console or clicked.
+''' FormNumber's own commands and menus, typed into the matrix console or clicked.
 ''' </summary>
 Public Class CommandTests
 

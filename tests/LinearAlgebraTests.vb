@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issues 4 and 5 through the matrix console: dense linear algebra, decompositions, eigenproblems,
+''' Through the matrix console: dense linear algebra, decompositions, eigenproblems,
 ''' SVD and sparse matrices. Factors are checked by multiplying them back with the console's own mul.
 ''' </summary>
 Public Class LinearAlgebraTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 9 through the matrix console: integration, roots, nonlinear systems and fits, optimisation,
+''' Through the matrix console: integration, roots, nonlinear systems and fits, optimisation,
 ''' ODEs and implicit plots, each by the ClassMatrix members or the Calculator\ code templates
 ''' compiled by RunCode.
 ''' </summary>

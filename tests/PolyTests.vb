@@ -1,4 +1,4 @@
-''' <summary>Polynomials, interpolation, fitting, transforms and continued fractions (issue 6).</summary>
+''' <summary>Polynomials, interpolation, fitting, transforms and continued fractions.</summary>
 Public Class PolyTests
 
     <Fact>
