@@ -204,7 +204,7 @@ Partial Public Class FormNumber
                             ' mainname now holds a separator line, //year/month/day
                             ' hour:minute:second with no zero padding. It is appended to both
                             ' history files to mark the start of this session.
-                            mainname = vbCrLf & "//" & Now.Year.ToString & "/" & Now.Month.ToString & "/" & Now.Day.ToString & " " & Now.Hour.ToString & ":" & Now.Minute.ToString & ":" & Now.Second.ToString
+                            mainname = HistoryMark()
                             If My.Computer.FileSystem.FileExists(History) Then
                                 ' 33554432 bytes is 32 MiB. A larger file is deleted, so the
                                 ' append below starts it afresh.

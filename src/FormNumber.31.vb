@@ -187,17 +187,26 @@ Partial Public Class FormNumber
         End If
     End Sub
 
+    ''' <summary>
+    ''' A session mark for the history files: a newline, "//" and the time as year/month/day
+    ''' hour:minute:second with no zero padding, all from one reading of the clock.
+    ''' </summary>
+    Public Function HistoryMark() As String
+        Dim t As DateTime = Now
+        Return vbCrLf & "//" & t.Year.ToString & "/" & t.Month.ToString & "/" & t.Day.ToString & " " & t.Hour.ToString & ":" & t.Minute.ToString & ":" & t.Second.ToString
+    End Function
+
     Private Sub 清空ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 清空ToolStripMenuItem.Click
         If My.Computer.FileSystem.FileExists(History) Then
             ' Clearing replaces the file with one line: a newline, "//" and the current time. The
             ' parts are not zero-padded, for example 9:05:03 becomes "9:5:3".
-            Dim s As String = vbCrLf & "//" & Now.Year.ToString & "/" & Now.Month.ToString & "/" & Now.Day.ToString & " " & Now.Hour.ToString & ":" & Now.Minute.ToString & ":" & Now.Second.ToString
+            Dim s As String = HistoryMark()
             My.Computer.FileSystem.WriteAllText(History, s, False)
         End If
     End Sub
     Private Sub 清空ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 清空ToolStripMenuItem1.Click
         If My.Computer.FileSystem.FileExists(HistoryPlural) Then
-            Dim s As String = vbCrLf & "//" & Now.Year.ToString & "/" & Now.Month.ToString & "/" & Now.Day.ToString & " " & Now.Hour.ToString & ":" & Now.Minute.ToString & ":" & Now.Second.ToString
+            Dim s As String = HistoryMark()
             My.Computer.FileSystem.WriteAllText(HistoryPlural, s, False)
         End If
     End Sub

@@ -208,11 +208,7 @@ Public Class FormSet
             FormNumber.HistoryPlural = path & "HistoryPlural.sk"
             path = path & "History"
             FormNumber.History = path & "Matrix.sk"
-            ' Each session mark is a new line starting with "//", then the time as year/month/day
-            ' hour:minute:second with no zero padding.
-            Dim s As String = vbCrLf & "//"
-            Dim t As DateTime = Now
-            s = s & t.Year.ToString() & "/" & t.Month.ToString() & "/" & t.Day.ToString() & " " & t.Hour.ToString() & ":" & t.Minute.ToString() & ":" & t.Second.ToString()
+            Dim s As String = FormNumber.HistoryMark()
             My.Computer.FileSystem.WriteAllText(FormNumber.History, s, True)
             My.Computer.FileSystem.WriteAllText(FormNumber.HistoryPlural, s, True)
         Else
