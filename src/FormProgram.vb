@@ -40,8 +40,10 @@ Public Class FormProgram
     Private Sub FormProgram_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' KeyWord.sk is read in the system default encoding. VB_Key_Pop=【…】 holds the completion
         ' list and VB_Reg_Green=【…】 the colouring pattern, with line breaks inside them removed. A
-        ' missing list falls back to "|Abs|", and a pattern that does not compile falls back to
-        ' the built-in one.
+        ' missing list falls back to "|Abs|", and a missing pattern or one that does not compile
+        ' falls back to the built-in one: a ' comment to the end of the line, or an identifier
+        ' followed by optional spaces and "(".
+        Const BuiltInGreen As String = "(?i)'.+|\b[a-z][a-z\d_]* *\("
         Dim temp As String = My.Forms.FormNumber.ApplicationDirectoryName & "KeyWord.sk"
         If My.Computer.FileSystem.FileExists(temp) = True Then
             temp = My.Computer.FileSystem.ReadAllText(temp, System.Text.Encoding.Default)
@@ -56,15 +58,13 @@ Public Class FormProgram
             temp = reg2.Match(temp).Value
             Try
                 temp = temp.Replace(vbCrLf, "")
-                If temp = "" Then temp = "(?i)'.+|\b[a-z][a-z\d_]* *\("
+                If temp = "" Then temp = BuiltInGreen
                 RegGreen = New Regex(temp)
             Catch ex As Exception
-                ' Built-in pattern: a ' comment to the end of the line, or an identifier followed
-                ' by optional spaces and "(".
-                RegGreen = New Regex("(?i)'.+|\b[a-z][a-z\d_]* *\(")
+                RegGreen = New Regex(BuiltInGreen)
             End Try
         Else
-            RegGreen = New Regex("(?i)'.+|\b[a-z][a-z\d_]* *\(")
+            RegGreen = New Regex(BuiltInGreen)
             FunctionPop = "|Abs|"
         End If
         Me.BackColor = My.Forms.FormNumber.BackColor
