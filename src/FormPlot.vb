@@ -1265,6 +1265,11 @@ P:
         SetPlotImage(BitMap)
     End Sub
 
+    ''' <summary>The step between an axis's first two ticks, or 0 when it has only one.</summary>
+    Private Function TickStep(ByVal Value() As Double) As Double
+        Return If(Value.Length > 1, Value(1) - Value(0), 0)
+    End Function
+
     Private Sub SetPlotImage(ByVal NewImage As Image)
         Dim OldImage As Image = PictureBox_Plot.Image
         PictureBox_Plot.Image = NewImage
@@ -1617,10 +1622,9 @@ P:
     Private Sub 间距ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 间距ToolStripMenuItem.Click
         Dim m As Boolean = TopMost
         TopMost = False
-        ' The default step comes from the first two labels, so yk needs at least two numeric
-        ' labels. y_Length is recomputed because y labels set the left margin; the x handlers skip
-        ' this.
-        Dim s As String = InputBox("输入每个刻度的间隔值", "间隔", CStr(If(y_Value.Length > 1, y_Value(1) - y_Value(0), 0)))
+        ' The default step is the one between the first two ticks, whatever their labels say.
+        ' y_Length is recomputed because y labels set the left margin; the x handlers skip this.
+        Dim s As String = InputBox("输入每个刻度的间隔值", "间隔", CStr(TickStep(y_Value)))
         Dim aa As Double = 0
         Try
             aa = CDbl(s)
@@ -1659,7 +1663,7 @@ P:
         TopMost = m
         ' The start must be at or below Min_y, otherwise nothing changes; a start of 0 falls back
         ' to automatic placement.
-        If SetCoordinateObj(Max_Y, Min_y, y_Value, yk, If(y_Value.Length > 1, y_Value(1) - y_Value(0), 0), aa) Then
+        If SetCoordinateObj(Max_Y, Min_y, y_Value, yk, TickStep(y_Value), aa) Then
             y_Length = 0
             Dim G As Graphics = PictureBox_Plot.CreateGraphics
             Dim i As Integer
@@ -1706,7 +1710,7 @@ P:      TopMost = m
     Private Sub 间距ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 间距ToolStripMenuItem1.Click
         Dim m As Boolean = TopMost
         TopMost = False
-        Dim s As String = InputBox("输入每个刻度的间隔值", "间隔", CStr(If(x_Value.Length > 1, x_Value(1) - x_Value(0), 0)))
+        Dim s As String = InputBox("输入每个刻度的间隔值", "间隔", CStr(TickStep(x_Value)))
         Dim aa As Double = 0
         Try
             aa = CDbl(s)
@@ -1734,7 +1738,7 @@ P:      TopMost = m
             Exit Sub
         End Try
         TopMost = m
-        If SetCoordinateObj(Max_X, Min_x, x_Value, xk, If(x_Value.Length > 1, x_Value(1) - x_Value(0), 0), aa) Then
+        If SetCoordinateObj(Max_X, Min_x, x_Value, xk, TickStep(x_Value), aa) Then
 
             Plot()
         End If
