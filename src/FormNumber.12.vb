@@ -354,9 +354,11 @@ Partial Public Class FormNumber
                     ' ImportData gets the whole argument array, and the filter is in the
                     ' "label|pattern" form used by file-dialog Filter properties.
                     ImportData(tmp, True, "*.Stream|*.Stream")
-                    ' Same Enter handling as the plot commands: the key press is swallowed and the
-                    ' newline appended here.
-                    e.SuppressKeyPress = True
+                    ' Same Enter handling as the plot commands: the key press, if any, is swallowed
+                    ' and the newline appended here.
+                    If Not e Is Nothing Then
+                        e.SuppressKeyPress = True
+                    End If
                     RichTextBox_math1.AppendText(vbCrLf)
                 ElseIf comment = "iloveyou" Then
                     I_Love_You(name_)
