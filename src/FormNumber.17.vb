@@ -437,9 +437,10 @@ Partial Public Class FormNumber
         Dim i As Integer, j As Integer, b(,) As Double
         ReDim b(0, 0)
         If Run_Function.Math_Matrix_EigenValue(k, m, 1000, 10, b, False) = False Then Return 0
-        ' k is passed ByVal, but the array is still shared, so this call and the sort below
-        ' overwrite the caller's matrix. From here each row of k is read as one eigenvalue, with
-        ' column 0 the real part and column 1 the imaginary part.
+        ' Int2 gives k a new array, so the matrix is kept in a for the block sizes. From here
+        ' each row of k is read as one eigenvalue, with column 0 the real part and column 1 the
+        ' imaginary part.
+        Dim a(,) As Double = k
         Call Int2(b, m, k)
         m = m - 1
         For i = 0 To m
@@ -490,9 +491,10 @@ Partial Public Class FormNumber
             ret(i, i) = k(i, 0)
         Next
         ' j marks where the current run of equal eigenvalues starts, and k(0,0) holds that run's
-        ' value. Each run gets 1s on its superdiagonal, so every repeated eigenvalue forms one
-        ' Jordan block. Example: eigenvalues 2, 2, 3 give [[2,1,0],[0,2,0],[0,0,3]]. The
-        ' comparison is exact, so values that differ only in the last digit form separate blocks.
+        ' value. JordanBlocks splits each run into its Jordan blocks. Example: eigenvalues 2, 2, 3
+        ' give [[2,1,0],[0,2,0],[0,0,3]] for that matrix itself, but the diagonal for
+        ' [[2,0,0],[0,2,0],[0,0,3]]. The comparison is exact, so values that differ only in the
+        ' last digit form separate runs.
         j = -1
         For i = 0 To m
             If j = -1 Then
@@ -500,22 +502,46 @@ Partial Public Class FormNumber
                 j = i
             Else
                 If ret(i, i) <> k(0, 0) Then
-                    While j < i - 1
-                        ret(j, j + 1) = 1
-                        j = j + 1
-                    End While
+                    JordanBlocks(a, m + 1, j, i - 1, ret)
                     j = i
                     k(0, 0) = ret(i, i)
                 End If
             End If
         Next
         ' This closes the final run, which the loop above leaves open.
-        While j < m
-            ret(j, j + 1) = 1
-            j = j + 1
-        End While
+        JordanBlocks(a, m + 1, j, m, ret)
         Return 1
     End Function
+
+    ''' <summary>
+    ''' Puts the 1s of the Jordan blocks of the eigenvalue ret(s, s), whose run fills the diagonal
+    ''' from s to e. With N = a - ret(s, s)·I, rank(N^(p-1)) - rank(N^p) blocks are p or more long;
+    ''' the blocks are laid longest first. Example: the identity gives rank 0 at p = 1, so every
+    ''' block is 1 long, and [[2,1],[0,2]] gives one block 2 long.
+    ''' </summary>
+    Private Sub JordanBlocks(ByVal a(,) As Double, ByVal n As Integer, ByVal s As Integer, ByVal e As Integer, ByRef ret(,) As Double)
+        Dim i, p, r, count(e - s + 1) As Integer
+        Dim nn(,) As Double = CType(a.Clone, Double(,)), pw(,) As Double
+        For i = 0 To n - 1
+            nn(i, i) -= ret(s, s)
+        Next
+        pw = nn
+        r = n
+        For p = 1 To e - s + 1
+            i = Run_Function.Math_Matrix_Rank(pw, 10)
+            count(p) = r - i
+            r = i
+            Run_Function.Math_Matrix_Mul(pw, nn, n, pw)
+        Next
+        ' Block b has one 1 for each p from 2 on with count(p) >= b.
+        p = s
+        For b As Integer = 1 To count(1)
+            For i = 2 To e - s + 1
+                If count(i) >= b And p < e Then ret(p, p + 1) = 1 : p += 1
+            Next
+            p += 1
+        Next
+    End Sub
 
     ''' <summary>黎曼函数,伯努利函数.εi函数的总函数</summary>
     ''' <param name="a">变量。可以为矩阵变量</param>

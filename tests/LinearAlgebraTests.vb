@@ -191,9 +191,11 @@ Public Class LinearAlgebraTests
         Same({root, root, root, -root}, Run("eigs2(lew,10)"))
         Same({root, root}, Run("eigtor(lew,3)"))
         Assert.Contains("你给的值不是此矩阵的特征值", Run("eigtor(lew,2)"))
-        ' The companion matrix polyroot builds has a spurious zero eigenvalue, which the descending
-        ' modulus order puts last, where polyroot drops it.
+        ' polyroot's roots are the eigenvalues of the companion matrix, by descending modulus.
         Same({-2, 0, 1, 0}, Run("polyroot(lep)"))
+        ' A repeated eigenvalue gets as many Jordan blocks as it has independent eigenvectors.
+        Run("lej=[2,1,0;0,2,0;0,0,2]")
+        Same({2, 1, 0, 0, 2, 0, 0, 0, 2}, Run("jordan(lej)"))
         Assert.Contains("只支持求方阵的特征值", Run("eig(len)"))
         Assert.Contains("只支持求对称矩阵的特征值", Run("eigs(ler)"))
     End Sub
