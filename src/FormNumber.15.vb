@@ -531,11 +531,11 @@ Partial Public Class FormNumber
                 If kk = 0 Then
                     ret(i, j) = CLng(b)
                 Else
-                    ' In E notation the mantissa is rounded on its own and then scaled. Example:
-                    ' 1.2E+20 becomes 1 x 10^20.
-                    ret(i, j) = CLng(Mid(b, 1, kk - 1))
+                    ' In E notation the mantissa is scaled first and then rounded, since CLng
+                    ' cannot hold 1.2E+20. Example: 1.5E-05 becomes 0.
+                    ret(i, j) = CDbl(Mid(b, 1, kk - 1))
                     b = Mid(b, kk + 1, b.Length - kk)
-                    ret(i, j) = ret(i, j) * 10 ^ CInt(b)
+                    ret(i, j) = Math.Round(ret(i, j) * 10 ^ CInt(b))
                 End If
             Next j
         Next i

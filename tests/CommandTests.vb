@@ -10,6 +10,8 @@ Public Class CommandTests
         Assert.Matches("\[ 8\.0+ +1\.0+ +6\.0+\s+3\.0+ +5\.0+ +7\.0+\s+4\.0+ +9\.0+ +2\.0+ \]", Run("mg=magic(3)"))
         Assert.Matches("\[ 3\.0+ +5\.0+ +7\.0+\s+4\.0+ +9\.0+ +2\.0+\s+8\.0+ +1\.0+ +6\.0+ \]", Run("sortcol(mg,1)"))
         Assert.Matches("\[ 8\.0+ +1\.0+ +6\.0+\s+4\.0+ +9\.0+ +2\.0+ \]", Run("deleterow(mg,2)"))
+        Run("mgr=[0.000015,1.2e20,2.5]")
+        Assert.Contains("[ 0.00000000000000    1.2000000000E+20    2.00000000000000 ]", Run("int(mgr)"))
     End Sub
 
     <Fact>
