@@ -364,18 +364,18 @@ Partial Public Class FormNumber
         End If
         ' Companion matrix: the top row is −a(j)/a(lead) and ones sit below the diagonal, so its
         ' eigenvalues are the roots. x^2−3x+2 gives [[3,−2],[1,0]], with eigenvalues 2 and 1.
-        ReDim m2(b, b)
+        ReDim m2(b - 1, b - 1)
         b = 0
         For j = index + 1 To index2
             m2(0, b) = -MathArray(0, j) / MathArray(0, index)
             b += 1
         Next
         index2 -= index
-        For b = 1 To index2
+        For b = 1 To index2 - 1
             m2(b, b - 1) = 1
         Next
-        If Run_Function.Math_Matrix_EigenValue(m2, index2 + 1, 400, 10, ReturnArray, True) Then
-            index2 = ReturnArray.Length \ 2 - 1
+        If Run_Function.Math_Matrix_EigenValue(m2, index2, 400, 10, ReturnArray, True) Then
+            index2 = ReturnArray.Length \ 2
             ' For odd degree k keeps 0 from its declaration, and a mixed even polynomial sets it
             ' to 0, so eigenvalues are roots as they stand. Otherwise each eigenvalue is y = x^2
             ' and yields the two rows +sqrt(y) and −sqrt(y).

@@ -25,6 +25,8 @@ Public Class PolyTests
         Run("pe=[1,-3,2]") : Run("pw=[1,0,1]")
         Assert.Matches("方程:x\^2-3\*x\+2=0 的根如下\s+x\(1\)= 2\s+x\(2\)= 1", Run("polyroot(pe)"))
         Assert.Matches("x\(1\)= 1i\s+x\(2\)= -1i", Run("polyroot(pw)"))
+        Run("pz=[1,-1,0]")
+        Assert.Matches("x\(1\)= 1\s+x\(2\)= 0\s", Run("polyroot(pz)"))
         Assert.Contains("ans = ""(x^2+0*x+1)""", Run("polyroots(pw)"))
     End Sub
 
