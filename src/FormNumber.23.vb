@@ -426,7 +426,7 @@ Partial Public Class FormNumber
     Private Sub LinProg(ByVal A_ As String, ByVal B_ As String, ByVal Type_ As String, ByVal f_ As String, ByVal IsMax As String, _
                         ByVal name_ As String)
         Dim ms(3) As Int32, m As Int32, n As Int32, b(,) As Double, i As Int32, j As Int32, c(,) As Double, k As Int32
-        Dim f(), t1 As Double, t2 As Double, ismin As Int32, ism As Int32, ism1 As Int32, qishu(,) As Double, t As Int32
+        Dim f(), w(), t1 As Double, t2 As Double, ismin As Int32, ism As Int32, ism1 As Int32, qishu(,) As Double, t As Int32
         m = GetMathIndex(A_)
         If m = -1 Then
             DispContant("无法识别的矩阵变量:" & A_)
@@ -466,10 +466,10 @@ Partial Public Class FormNumber
         ms(3) = m
         Dim xs(), yi, xin As Int32
         m = Math1(ms(0)).m
-        ' Example: a 2x3 A_ gives m=2, n=2 and j=4, so the table has 3 variable columns and 2
-        ' added columns.
+        ' Example: a 2x3 A_ gives m=2, n=2 and j=6, so the table has 3 variable columns, 2
+        ' added columns and 2 artificial columns.
         n = Math1(ms(0)).K1.Length \ m - 1
-        j = m + n
+        j = 2 * m + n
         m = m - 1
         ReDim b(m + 1, j), c(m + 1, 0), f(j)
         'm=水平方程+方程线性规划数
@@ -479,8 +479,8 @@ Partial Public Class FormNumber
             b(0, i) = -Math1(ms(3)).K1(0, i)
         Next
         ' Table layout: row 0 is the negated objective and rows 1 to m+1 are the constraints.
-        ' Columns 0..n are the variables, and n+1..j hold one added column per constraint, whose
-        ' index xs keeps as the starting basis.
+        ' Columns 0..n are the variables, n+1..n+m+1 hold one added column per constraint, whose
+        ' index xs keeps as the starting basis, and n+m+2..j one artificial column per constraint.
         For i = 1 To m + 1    '目标方程
             For t = 0 To n
                 b(i, t) = Math1(ms(0)).K1(i - 1, t)
@@ -490,13 +490,13 @@ Partial Public Class FormNumber
         For i = 1 To m + 1  '增加变量
             k = k + 1
             xs(i - 1) = k
-            ' Without Type_, every added column gets +1. A positive Type_ entry gives -1, and any
-            ' other entry gives +1.
+            ' Without Type_, every added column gets +1. A positive Type_ entry (≥) gives -1, a
+            ' negative one (≤) +1, and a zero one (=) leaves the column 0.
             If ms(2) = -1 Then
                 b(i, k) = 1
             ElseIf Math1(ms(2)).K1(i - 1, 0) > 0 Then
                 b(i, k) = -1
-            Else
+            ElseIf Math1(ms(2)).K1(i - 1, 0) < 0 Then
                 b(i, k) = 1
             End If
         Next
@@ -526,9 +526,29 @@ Partial Public Class FormNumber
         Else
             f_ = "max(f)="
         End If
+        ' A row whose added column is not +1 (≥, = or flipped) starts the basis from its
+        ' artificial column n+m+1+i instead. Row 0 then first maximizes minus the sum of the
+        ' artificials, and w keeps the objective row until that first phase ends.
+        For i = 1 To m + 1
+            If b(i, n + i) <> 1 Then
+                If w Is Nothing Then
+                    ReDim w(j)
+                    For t = 0 To j
+                        w(t) = b(0, t)
+                        b(0, t) = 0
+                    Next
+                End If
+                For t = 0 To j
+                    b(0, t) = b(0, t) - b(i, t)
+                Next
+                c(0, 0) = c(0, 0) - c(i, 0)
+                b(i, n + m + 1 + i) = 1
+                xs(i - 1) = n + m + 1 + i
+            End If
+        Next
         Do '求出入基变量
             ' A column is a candidate only if no row lists it in xs. When every nonbasic entry of
-            ' row 0 is nonnegative, the loop runs past j and the current table is final.
+            ' row 0 is nonnegative, the loop runs past j and the current phase is done.
             For ism = 0 To j
                 ism1 = 0
                 For t = 0 To m
@@ -541,6 +561,33 @@ Partial Public Class FormNumber
                     If b(0, ism) < 0 Then Exit For
                 End If
             Next
+            If Not w Is Nothing And (ism > j Or Array.FindIndex(xs, Function(x) x > n + m + 1) = -1) Then
+                ' The first phase ends at its optimum or once no artificial is basic. Artificials
+                ' left above 0 mean no x meets the constraints. Otherwise the objective row comes
+                ' back, artificial columns out of the basis are cleared so they never enter
+                ' again, and row 0 is reduced on the basis.
+                If c(0, 0) < -0.000000001 Then DispContant("目标函数无解!") : Exit Sub
+                For t = 0 To j
+                    b(0, t) = w(t)
+                Next
+                c(0, 0) = 0
+                For t = n + m + 2 To j
+                    If Array.IndexOf(xs, t) = -1 Then
+                        For i = 1 To m + 1
+                            b(i, t) = 0
+                        Next
+                    End If
+                Next
+                For t = 0 To m
+                    t1 = b(0, xs(t))
+                    For xin = 0 To j
+                        b(0, xin) = b(0, xin) - b(t + 1, xin) * t1
+                    Next
+                    c(0, 0) = c(0, 0) - c(t + 1, 0) * t1
+                Next
+                w = Nothing
+                Continue Do
+            End If
             If ism > j Then '求解结束
                 ' Each basic variable takes its row's right side; all other entries of f stay 0.
                 For t = 0 To m
