@@ -77,8 +77,8 @@ Partial Public Class FormNumber
                         t1 = New Double(2, 2) {}
 
                         ' The columns are d1, -d2 and P2 - P4. Rank 3 means skew lines and rank 1
-                        ' means the same line. Otherwise s*d1 - t*d2 = P4 - P2 is solved by
-                        ' pseudoinverse.
+                        ' means the same line. Rank 2 with d1 parallel to d2 means parallel lines.
+                        ' Otherwise s*d1 - t*d2 = P4 - P2 is solved by pseudoinverse.
                         For i = 0 To 2
                             t1(i, 0) = l1(0, i)
                             t1(i, 1) = -l4(0, i)
@@ -103,6 +103,10 @@ Partial Public Class FormNumber
                             l2(i, 1) = t1(i, 1)
                             l1(i, 0) = -t1(i, 2)
                         Next
+                        If Run_Function.Math_Matrix_Rank(l2, 10) = 1 Then
+                            par1 = "2直线没有交点"
+                            GoTo 2
+                        End If
                         Run_Function.Math_Matrix_Pinv(l2, t1)
                         Run_Function.Math_Matrix_Mul(t1, l1, 3, l2)
                         l1 = New Double(0, 2) {}
@@ -338,7 +342,7 @@ Partial Public Class FormNumber
                     GoTo 2
                 End If
                 Math1(i).GetK(par_3)
-                If par_3.Length <> 4 And Math1(i).m < 0.1 Then
+                If par_3.Length <> 4 Or Math1(i).m <> 1 Then
                     point1 = f & " 变量的维数必须是1*4的."
                     GoTo 1
                 End If
