@@ -156,8 +156,12 @@ Partial Public Class FormNumber
             End If
             '幂运算        
         ElseIf Type_ = 15 Then
-            ' Power is exp(k2*log(k1)), with k2 multiplied on the left of the logarithm.
+            ' Power is exp(k2*log(k1)), with k2 multiplied on the left of the logarithm. A zero
+            ' base has no logarithm: its power is 0 when the exponent's real part is positive,
+            ' and otherwise the logarithm's message ends the call.
+            If quaternions_Call(k1, Outcase2, 10)(0, 0) = 0 And k2(0, 0) > 0 Then Return Incase
             Incase = quaternions_Call(k1, Outcase2, 14)
+            If Incase Is Nothing Then Return Nothing
             Outcase = quaternions_Call(k2, Incase, 2)
             Incase = quaternions_Call(Outcase, Outcase2, 13)
             '平方根运算
@@ -314,6 +318,7 @@ Partial Public Class FormNumber
             Outcase(0, 0) = 1 - k1(0, 0)
             k2 = quaternions_Call(Incase, Outcase2, 14)
             Incase = quaternions_Call(Outcase, Outcase2, 14)
+            If k2 Is Nothing Or Incase Is Nothing Then Return Nothing
             For i = 0 To 3
                 Incase(0, i) = (k2(0, i) - Incase(0, i)) / 2
             Next
@@ -326,6 +331,7 @@ Partial Public Class FormNumber
             Outcase(0, 0) = k1(0, 0) - 1
             k2 = quaternions_Call(Incase, Outcase2, 14)
             Incase = quaternions_Call(Outcase, Outcase2, 14)
+            If k2 Is Nothing Or Incase Is Nothing Then Return Nothing
             For i = 0 To 3
                 Incase(0, i) = (k2(0, i) - Incase(0, i)) / 2
             Next
@@ -355,6 +361,7 @@ Partial Public Class FormNumber
                 Incase = quaternions_Call(k1, k2, 2)
                 Outcase = quaternions_Call(Incase, Outcase2, 31)
             End If
+            If Outcase Is Nothing Then Return Nothing
             Incase = quaternions_Call(k2, Outcase, 2)
             For i = 0 To 3
                 Incase(0, i) = -Incase(0, i)

@@ -44,6 +44,8 @@ Public Class CommandTests
         Run("qw=[0.5,0.2,-0.3,0.4]")
         Assert.Contains("[ 1.12691773913733   -0.21007777124748    0.31511665687122   -0.42015554249496 ]", Run("quaternionacos(qw)"))
         Assert.Contains("[ 0.52359877559829    0.00000000000000    0.00000000000000    0.00000000000000 ]", Run("quaternionasin(0.5)"))
+        Assert.Contains("[ 0.00000000000000    0.00000000000000    0.00000000000000    0.00000000000000 ]", Run("quaternionsqrt(0)"))
+        Assert.Contains("0不能取自然对数", Run("quaternionatanh(1)"))
     End Sub
 
     <Fact>
