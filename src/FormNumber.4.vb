@@ -457,11 +457,11 @@ Partial Public Class FormNumber
         s += vbNewLine + "minerro=temp*temp"
         s += vbNewLine + "temp=" & f2
         s += vbNewLine + "minerro=minerro+temp*temp"
-        ' Both loops stop before reaching x1_end or x2_end, and x2 restarts at x2_0 for each x1
-        ' row.
-        s += vbNewLine + "while " & x1 & "<sk1"
+        ' Both loops stop before reaching x1_end or x2_end, in the direction of their step, and x2
+        ' restarts at x2_0 for each x1 row.
+        s += vbNewLine + "while (" & x1 & "-sk1)*sign(h1)<0"
         s += vbNewLine + x2 & "=" & x2_0
-        s += vbNewLine + "while " & x2 & "<sk2"
+        s += vbNewLine + "while (" & x2 & "-sk2)*sign(h2)<0"
         s += vbNewLine + "temp=" & f1
         s += vbNewLine + "temp2=temp*temp"
         s += vbNewLine + "temp=" & f2

@@ -80,6 +80,9 @@ Public Class NonlinearTests
             Dim v() As Double = Values(Run(command & "(nlq,nlv,nlx0)"))
             Assert.True(Math.Abs(Math.Abs(v(0)) - 1.4142135623731) < 0.000001 AndAlso Math.Abs(v(0) - v(1)) < 0.000001, command)
         Next
+        ' The grid searched downwards, from (4, 4) to (0, 0), meets x + y = 3 and x - y = 1 at (2, 1).
+        Run("nlg1 ""x+y-3""") : Run("nlg2 ""x-y-1""")
+        Near({2, 1, 0}, Run("solverootsearchxy(nlg1,nlg2,4,4,0,0)"), 0.000001)
     End Sub
 
     <Fact>
