@@ -555,9 +555,9 @@ Partial Public Class FormNumber
         res += "Dim sk1 As Double=" & f & vbNewLine
         res += "Dim sk2 As Double=" & x & vbNewLine
         res += "Dim sk3 As Double" & vbNewLine
-        ' The second probe point is starts' text with digits appended, not a sum. Equal values at
-        ' both points count as a constant f: zero returns "0", and anything else returns "".
-        res += x & "=" & starts & "2.34278912" & vbNewLine
+        ' The second probe point lies 2.34278912 past starts. Equal values at both points count as
+        ' a constant f: zero returns "0", and anything else returns "".
+        res += x & "=" & starts & "+2.34278912" & vbNewLine
         res += "sk3=" & f & vbNewLine
         res += "if sk3=sk1" & vbNewLine
         res += "if sk3=0 then" & vbNewLine

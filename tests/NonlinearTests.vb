@@ -63,6 +63,8 @@ Public Class NonlinearTests
         Run("nlr ""x^2-2""")
         Near({1.4142135623731, 0}, Run("solverootnewton2(nlr,x,1)"), 0.000000000001)
         Near({1.4142135623731, 0}, Run("solverootsteffensen(nlr,x,1)"), 0.000000000001)
+        ' The grid from a start with a decimal point, in steps of (2.5-0.5)/100.
+        Near({1.42, 0.0164}, Run("solverootsearchx(nlr,0.5,2.5)"), 0.000000001)
         ' Without data every root in the interval is a column; with data each column gets its root.
         Near({-1.4142135623731, 1.4142135623731, 0, 0}, Run("solveimplicitfunction(nlr,x,2,-2,100,100,1e-12)"), 0.000000000001)
         Run("nli ""x^2-nla""") : Run("nla=[1,4,9]")
