@@ -142,7 +142,7 @@ Partial Public Class FormNumber
                 x = x.Replace("*x^0", "")
                 x = x.Replace("+1*", "+")
                 x = x.Replace("-1*", "-")
-                If x.EndsWith("x^1") Then x = Mid(x, 1, x.Length - 4)
+                If x.EndsWith("x^1") Then x = Mid(x, 1, x.Length - 2)
                 If x.StartsWith("+") Then x = Mid(x, 2, x.Length - 1)
             End If
 

@@ -92,6 +92,8 @@ Public Class PolyTests
         Assert.Contains("""2*x+1""", Run("polyfit(lx,ly,1)"))
         Assert.Contains("""-0.05*x^2+2.09*x+1.04""", Run("polyfit(lx,lz,2)"))
         Assert.Contains("""2.09*x+1.04""", Run("polyfit(lx,lz,2,1)"))
+        Run("lw=[0,2,4,6]")
+        Assert.Contains("""2*x""", Run("polyfit(lx,lw,1)"))
         Run("lf ""x^2""")
         Dim fitted As String = Run("lq=fit2(lf,0,1,2)")
         Assert.Equal(1.0, CDbl(System.Text.RegularExpressions.Regex.Match(fitted, "lq = ""([^*]+)\*x\^2").Groups(1).Value), 10)
