@@ -586,6 +586,7 @@ Partial Public Class FormNumber
         ' must match in rows and elements.
         If index_x = -1 Then
             If index_y <> -1 Then
+                m_x = m_y
                 t = Mt2_y.Length - 1
                 ReDim Preserve Mt2_x(t)
                 For i = 0 To t

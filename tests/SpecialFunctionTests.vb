@@ -11,6 +11,9 @@ Public Class SpecialFunctionTests
         Assert.Contains("[ 3.17805383034795 ]", Run("lngamma(5)"))
         Assert.Contains("[ 0.28468287047291 ]", Run("lngamma(2.5)"))
         Assert.Contains("[ 0.08333333333333 ]", Run("beta(2,3)"))
+        ' A number with a column keeps the column's shape: B(2,3) and B(2,4).
+        Run("sfcol=[3;4]")
+        Assert.Matches("\[ 0\.08333333333333\s*\n\s*0\.05000000000000 \]", Run("beta(2,sfcol)"))
         Assert.Contains("[ 0.84270079294971 ]", Run("erf(1)"))
         Run("sfneg=[-1]")
         Assert.Contains("[-0.84270079294971 ]", Run("erf(sfneg)"))
