@@ -80,8 +80,8 @@ Partial Public Class FormNumber
 #Region "曲线拟合"
     ''' <summary>
     ''' Least-squares polynomial fit of degree n to f over [a, b]. The right-hand side comes from
-    ''' 4-point Gauss–Legendre quadrature and is solved against the Hilbert matrix of order n+1 by
-    ''' Cholesky.
+    ''' 4-point Gauss–Legendre quadrature and is solved against the Hilbert matrix of order n+1,
+    ''' rescaled to [a, b], by Cholesky.
     ''' </summary>
     Private Sub Fit2(ByVal f As String, ByVal a As String, ByVal b As String, ByVal n As String, ByVal x As String, ByVal name_ As String)
         Dim i As Integer, pnow As Integer
@@ -119,6 +119,13 @@ Partial Public Class FormNumber
         End Try
         ReDim res(0, 0)
         Hilbert(DN + 1, res)
+        ' Entry 1/(i+j+1) is the integral of x^(i+j) over [0, 1]; times b^(i+j+1)-a^(i+j+1) it is
+        ' the integral over [a, b].
+        For i = 0 To DN
+            For pnow = 0 To DN
+                res(i, pnow) *= CDbl(b) ^ (i + pnow + 1) - CDbl(a) ^ (i + pnow + 1)
+            Next
+        Next
         ReDim ss(DN)
         funs = "public function Main() as string"
         funs += vbNewLine + "dim x as double"
@@ -333,6 +340,16 @@ Partial Public Class FormNumber
                 z2(p1) += z1(p1) * s4(pnow)
             Next
         Next
+        ' z2 holds the coefficients in the [-1, 1] variable t = (2x-b-a)/(b-a); Horner's rule in t
+        ' turns them into coefficients in x.
+        ReDim z1(n)
+        For pnow = n To 0 Step -1
+            For p1 = n To 1 Step -1
+                z1(p1) = (z1(p1 - 1) * 2 - z1(p1) * (CDbl(b) + CDbl(a))) / (CDbl(b) - CDbl(a))
+            Next
+            z1(0) = -z1(0) * (CDbl(b) + CDbl(a)) / (CDbl(b) - CDbl(a)) + z2(pnow)
+        Next
+        z2 = z1
         f2 = ""
         ' erro_ counts decimal places: 6 gives a cut-off of 0.1^6 = 1e-6, and terms at or below it
         ' in size are dropped. 0 drops only exact zeros.

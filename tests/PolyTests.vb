@@ -97,6 +97,11 @@ Public Class PolyTests
         Run("lf ""x^2""")
         Dim fitted As String = Run("lq=fit2(lf,0,1,2)")
         Assert.Equal(1.0, CDbl(System.Text.RegularExpressions.Regex.Match(fitted, "lq = ""([^*]+)\*x\^2").Groups(1).Value), 10)
+        ' Off the unit interval, and by Legendre polynomials, x^2 is fitted by x^2 too.
+        fitted = Run("lq=fit2(lf,0,2,2)")
+        Assert.Equal(1.0, CDbl(System.Text.RegularExpressions.Regex.Match(fitted, "lq = ""([^*]+)\*x\^2").Groups(1).Value), 10)
+        fitted = Run("lq=fit(lf,0,1,2)")
+        Assert.Equal(1.0, CDbl(System.Text.RegularExpressions.Regex.Match(fitted, "lq = ""([^*]+)\*x\^2").Groups(1).Value), 10)
     End Sub
 
     <Fact>
