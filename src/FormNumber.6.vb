@@ -574,12 +574,12 @@ Partial Public Class FormNumber
                 inf = inf.Replace("+-", "-")
                 f = RegReplace(f, "\b" & x & "\b", inf)
             End If
-            ' Reflection for a -inf end, after the shift, so f(x) becomes f(a - x); the Replace
-            ' calls tidy doubled signs.
+            ' Reflection for a -inf end, after the shift, so f(x) becomes f(a - x); the two
+            ' replacements tidy doubled signs, but not before ^, which binds tighter than the sign.
             If i = -1 Then
                 f = RegReplace(f, "\b" & x & "\b", "(-" & x & ")")
-                f = f.Replace("-(-" & x & ")", "+" & x)
-                f = f.Replace("+(-" & x & ")", "-" & x)
+                f = RegReplace(f, "-\(-" & x & "\)(?!\^)", "+" & x)
+                f = RegReplace(f, "\+\(-" & x & "\)(?!\^)", "-" & x)
             End If
         Else
             If inf = "inf" Then
@@ -597,11 +597,12 @@ Partial Public Class FormNumber
             End If
             If i = -1 Then
                 f = RegReplace(f, "\b" & x & "\b", "(-" & x & ")")
-                f = f.Replace("-(-" & x & ")", "+" & x)
-                f = f.Replace("+(-" & x & ")", "-" & x)
+                f = RegReplace(f, "-\(-" & x & "\)(?!\^)", "+" & x)
+                f = RegReplace(f, "\+\(-" & x & "\)(?!\^)", "-" & x)
             End If
-            ' Reset so the sign flip below applies whenever the finite end is the upper limit.
-            i = 0
+            ' Negated so that, in both branches, i = -1 marks limits that run downwards (from inf,
+            ' or to -inf), and only those get the sign flip below.
+            i = -i
         End If
 
         ' Appended after the substitutions, so exp(x) uses the transformed variable and cancels
@@ -619,7 +620,7 @@ Partial Public Class FormNumber
 
             ss = RunCode(ss)
             If ss <> "" Then
-                If i = 0 Then
+                If i = -1 Then
                     If ss.StartsWith("-") Then
                         ss = Mid(ss, 2, ss.Length - 1)
                     Else

@@ -56,6 +56,11 @@ Public Class NonlinearTests
         Run("nli ""x""")
         Near({2}, Run("integralgaussadapt(nli,0,2)"), 0.00000000000001)
         Near({2}, Run("integralgausslobatto(nli,0,2)"), 0.00000000000001)
+        ' A -inf limit reflects the integrand, x^2 keeping its sign, and limits that run downwards
+        ' negate: e^x(1-x^2) from 0 to -inf is 1, e^x(1+x^2) from -inf to 0 is 3.
+        Run("nlneg ""exp(x)*(1-x^2)""") : Run("nlsq ""exp(x)*(1+x^2)""")
+        Near({1}, Run("integral(nlneg,0,-inf)"), 0.000000001)
+        Near({3}, Run("integral(nlsq,-inf,0)"), 0.000000001)
     End Sub
 
     <Fact>
