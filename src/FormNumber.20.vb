@@ -12,26 +12,29 @@ Partial Public Class FormNumber
         Dim str As String
         If x <> "x" Then
             If y = "x" Then
-                ' x is reused as the swap temporary, and the original variable name is not read
-                ' again.
-                x = x0 : x0 = y0 : y0 = x
+                ' The first name moves with its bounds to the second slot; x is then reused as the
+                ' swap temporary.
+                y = x : x = x0 : x0 = y0 : y0 = x
                 x = x1 : x1 = y1 : y1 = x
             ElseIf z = "x" Then
-                x = x0 : x0 = z0 : z0 = x
+                z = x : x = x0 : x0 = z0 : z0 = x
                 x = x1 : x1 = z1 : z1 = x
             Else
                 ' The replacement matches whole words only, so renaming t does not touch tan. The
                 ' integration variables are renamed to x, y and z, the names the generated code
-                ' declares.
+                ' declares, in f and in the inner bounds that may depend on them.
                 f = RegReplace(f, "\b" & x & "\b", "x")
+                y0 = RegReplace(y0, "\b" & x & "\b", "x") : y1 = RegReplace(y1, "\b" & x & "\b", "x")
+                z0 = RegReplace(z0, "\b" & x & "\b", "x") : z1 = RegReplace(z1, "\b" & x & "\b", "x")
             End If
         End If
         If y <> "y" Then
             If z = "y" Then
-                x = y0 : y0 = z0 : z0 = x
+                z = y : x = y0 : y0 = z0 : z0 = x
                 x = y1 : y1 = z1 : z1 = x
             Else
                 f = RegReplace(f, "\b" & y & "\b", "y")
+                z0 = RegReplace(z0, "\b" & y & "\b", "y") : z1 = RegReplace(z1, "\b" & y & "\b", "y")
             End If
         End If
         If z <> "z" Then
@@ -141,24 +144,28 @@ Partial Public Class FormNumber
 
         If x <> "x" Then
             If y = "x" Then
-                x = x0 : x0 = y0 : y0 = x
+                y = x : x = x0 : x0 = y0 : y0 = x
                 x = x1 : x1 = y1 : y1 = x
             Else
+                f = RegReplace(f, "\b" & x & "\b", "x")
                 y0 = RegReplace(y0, "\b" & x & "\b", "x") 'y1或y0可能转换成与x有关的函数表达式
                 y1 = RegReplace(y1, "\b" & x & "\b", "x")
             End If
         End If
         If y <> "y" Then
+            f = RegReplace(f, "\b" & y & "\b", "y")
             x0 = RegReplace(x0, "\b" & y & "\b", "y") 'x1或x0可能转换成与y有关的函数表达式
             x1 = RegReplace(x1, "\b" & y & "\b", "y")
         End If
-        Dim sk As String = x0 & x1
+        Dim sk As String = x0 & " " & x1
         ' If the outer bounds mention y, the roles are swapped. The inner bounds become the outer
-        ' ones, and y in the moved bounds is renamed to x so the inner range may depend on x.
+        ' ones, and y in the moved bounds is renamed to x so the inner range may depend on x; x and
+        ' y in f are swapped to match.
         If sk <> RegReplace(sk, "\by\b", "") Then 'x1或x0可能转换成与y有关的函数表达式
             'x,y的上下限顺序有误，做下面几行交换
             x = x0 : x0 = y0 : y0 = RegReplace(x, "\by\b", "x")
             x = x1 : x1 = y1 : y1 = RegReplace(x, "\by\b", "x")
+            f = RegReplace(RegReplace(RegReplace(f, "\bx\b", "@"), "\by\b", "x"), "@", "y")
         End If
         f = Run_Function.GetShortFunctionExpress(f)
         '将与积分内外限上下限函数组成类中一个函数，然后调用实现计算函数

@@ -61,6 +61,13 @@ Public Class NonlinearTests
         Run("nlneg ""exp(x)*(1-x^2)""") : Run("nlsq ""exp(x)*(1+x^2)""")
         Near({1}, Run("integral(nlneg,0,-inf)"), 0.000000001)
         Near({3}, Run("integral(nlsq,-inf,0)"), 0.000000001)
+        ' Bounds in the other variable: x from 0 to y, y from 0 to 1 gives 1/6. Names follow their
+        ' bounds: s·t over [0,1]×[0,2], x over y in [0,1] and x in [0,2], t·t with y up to t.
+        Run("nlxv ""x""") : Run("nlst ""s*t""") : Run("nltv ""t""")
+        Near({1 / 6}, Run("integralxy(nlxv,0,y,0,1)"), 0.000000001)
+        Near({1}, Run("integralxy(nlst,0,1,0,2,50,s,t)"), 0.000000001)
+        Near({2}, Run("integralxyz(nlxv,0,1,0,2,0,1,25,y,x)"), 0.000000001)
+        Near({1 / 3}, Run("integralxyz(nltv,0,1,0,t,0,1,25,t)"), 0.000000001)
     End Sub
 
     <Fact>
