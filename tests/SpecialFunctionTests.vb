@@ -33,6 +33,10 @@ Public Class SpecialFunctionTests
         ' Ten terms of 1 - 1/2 + 1/3 - ... reach ln 2 = 0.6931... only through Euler's transform.
         Run("spseries=[1,-0.5,0.3333333333333333,-0.25,0.2,-0.1666666666666667,0.1428571428571429,-0.125,0.1111111111111111,-0.1]")
         Assert.Contains("[ 0.6931", Run("eulersum(spseries)"))
+        ' seqf iterates x/2+1 from 0; an expression over 80 characters is cut between terms, not
+        ' inside sin.
+        Run("spsq ""x/2+1+0*x+0*x+0*sin(x)+0*sin(x)+0*sin(x)+0*sin(x)+0*sin(x)+0*sin(x)+0*sin(x)+0*sin(x)""")
+        Assert.Contains("[ 0.00000000000000    1.00000000000000    1.50000000000000    1.75000000000000 ]", Run("seqf(0,spsq,4)"))
     End Sub
 
     <Fact>
