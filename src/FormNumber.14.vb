@@ -24,7 +24,7 @@ Partial Public Class FormNumber
         Dim temp() As String = fs.Split(",")
         Dim k As Integer = temp.Length - 1
         Dim loc(k) As Integer
-        Dim i, j As Integer, lineCount As Short
+        Dim i, j, cut As Integer, lineCount As Short
         '将符号对应的编号得到
         While k >= 0
             ' SymsMath has two rows, so half its length is the column count. The search stops
@@ -123,12 +123,15 @@ Partial Public Class FormNumber
         For i = 0 To k
             temp(i) = pattern.Replace(SymsMath(1, loc(i)), AddressOf regf)
             j = temp(i).Length : fs = temp(i) : temp(i) = ""
-            ' The expression is split into 80-character pieces joined by line continuations.
-            ' Example: 170 characters give pieces of 80, 80 and 10.
+            ' The expression is split into pieces of at most 80 characters joined by line
+            ' continuations. Each cut goes before the last * / ^ ( ) or comma in the piece, so no
+            ' name or number is split; without one the rest stays on one line.
             Do While j > 80 '分为80一行
-                j -= 80
-                temp(i) += Mid(fs, 1, 80) + " _" + vbCrLf
-                fs = Mid(fs, 81, j)
+                cut = Mid(fs, 1, 80).LastIndexOfAny("*/^(),".ToCharArray())
+                If cut < 1 Then Exit Do
+                j -= cut
+                temp(i) += Mid(fs, 1, cut) + " _" + vbCrLf
+                fs = Mid(fs, cut + 1, j)
             Loop
             temp(i) += fs
             temp(i) = RetStr.Replace("f1", temp(i))

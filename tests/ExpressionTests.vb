@@ -52,6 +52,9 @@ Public Class ExpressionTests
         Run("exf ""x^3""")
         Assert.Contains("ans = ""3*x^2""", Run("symexpressionderivation(exf)"))
         Assert.Contains("[ 12   ]", Run("symexpressionderivation(exf,x,2)"))
+        ' The numeric diff cuts an expression over 80 characters between terms, not inside exp.
+        Run("exl ""1+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+1""")
+        Assert.Contains("[ 32.61938194", Run("diff(exl,1)"))
     End Sub
 
     <Fact>

@@ -66,6 +66,11 @@ Public Class PlotTests
         Dim p As plugin.FormPlot = Opens("plot(pf)")
         Assert.Equal(81.0, p.Matrix_y(0).K1(0, 19))
         p.Dispose()
+        ' An expression over 80 characters is cut between terms, not inside exp.
+        Run("pl ""1000000+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+1""")
+        p = Opens("plot(pl)")
+        Assert.Equal(1000013.0, p.Matrix_y(0).K1(0, 10))
+        p.Dispose()
     End Sub
 
     <Fact>
