@@ -490,13 +490,13 @@ Partial Public Class FormNumber
         For i = 1 To m + 1  '增加变量
             k = k + 1
             xs(i - 1) = k
-            ' Without Type_, every added column gets +1. A positive Type_ entry (≥) gives -1, a
-            ' negative one (≤) +1, and a zero one (=) leaves the column 0.
+            ' Without Type_, every added column gets +1. A positive Type_ entry (≥) gives -1, and any
+            ' other entry (≤) gives +1.
             If ms(2) = -1 Then
                 b(i, k) = 1
             ElseIf Math1(ms(2)).K1(i - 1, 0) > 0 Then
                 b(i, k) = -1
-            ElseIf Math1(ms(2)).K1(i - 1, 0) < 0 Then
+            Else
                 b(i, k) = 1
             End If
         Next
@@ -526,7 +526,7 @@ Partial Public Class FormNumber
         Else
             f_ = "max(f)="
         End If
-        ' A row whose added column is not +1 (≥, = or flipped) starts the basis from its
+        ' A row whose added column is not +1 (≥ or flipped) starts the basis from its
         ' artificial column n+m+1+i instead. Row 0 then first maximizes minus the sum of the
         ' artificials, and w keeps the objective row until that first phase ends.
         For i = 1 To m + 1

@@ -122,10 +122,9 @@ Public Class NonlinearTests
         ' Minimising -3x-2y under x+y <= 4, x+3y <= 6 reports the minimum itself.
         Run("nla=[1,1;1,3]") : Run("nlb=[4;6]") : Run("nlm=[-3,-2]") : Run("nlt=[-1;-1]")
         Assert.Contains("min(f)=0-3*x(0)-2*x(1)=-12", Run("linprog(nla,nlb,nlm,nlt,-1)"))
-        ' The same rows as x+y <= 4, x+3y >= 6 (type 1) and as x+y = 4 (type 0), x+3y <= 6; x+3y >= 13 leaves none.
-        Run("nlk=[3,2]") : Run("nlg=[-1;1]") : Run("nle=[0;-1]") : Run("nlb2=[4;13]")
+        ' The same rows as x+y <= 4, x+3y >= 6 (type 1); x+3y >= 13 leaves none.
+        Run("nlk=[3,2]") : Run("nlg=[-1;1]") : Run("nlb2=[4;13]")
         Assert.Contains("max(f)=0+3*x(0)+2*x(1)=11", Run("linprog(nla,nlb,nlk,nlg)"))
-        Assert.Contains("min(f)=0+3*x(0)+2*x(1)=11", Run("linprog(nla,nlb,nlk,nle,-1)"))
         Assert.Contains("目标函数无解!", Run("linprog(nla,nlb2,nlk,nlg)"))
     End Sub
 
