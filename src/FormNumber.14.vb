@@ -24,7 +24,7 @@ Partial Public Class FormNumber
         Dim temp() As String = fs.Split(",")
         Dim k As Integer = temp.Length - 1
         Dim loc(k) As Integer
-        Dim i, j, cut As Integer, lineCount As Short
+        Dim i, j As Integer, lineCount As Short
         '将符号对应的编号得到
         While k >= 0
             ' SymsMath has two rows, so half its length is the column count. The search stops
@@ -122,18 +122,7 @@ Partial Public Class FormNumber
         Dim pattern As Regex = New Regex("\bx\b")
         For i = 0 To k
             temp(i) = pattern.Replace(SymsMath(1, loc(i)), AddressOf regf)
-            j = temp(i).Length : fs = temp(i) : temp(i) = ""
-            ' The expression is split into pieces of at most 80 characters joined by line
-            ' continuations. Each cut goes before the last * / ^ ( ) or comma in the piece, so no
-            ' name or number is split; without one the rest stays on one line.
-            Do While j > 80 '分为80一行
-                cut = Mid(fs, 1, 80).LastIndexOfAny("*/^(),".ToCharArray())
-                If cut < 1 Then Exit Do
-                j -= cut
-                temp(i) += Mid(fs, 1, cut) + " _" + vbCrLf
-                fs = Mid(fs, cut + 1, j)
-            Loop
-            temp(i) += fs
+            temp(i) = SplitLongExpression(temp(i)) '分为80一行
             temp(i) = RetStr.Replace("f1", temp(i))
             temp(i) = RunCode(temp(i))
             ' An empty result from RunCode ends the plot with nothing shown.

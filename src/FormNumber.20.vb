@@ -337,7 +337,7 @@ Partial Public Class FormNumber
     End Sub
 
     Private Sub sequence2(ByVal f As String, ByVal a0 As String, ByVal n_ As String, ByVal name_ As String)
-        Dim ss As String, r, i, k As Integer
+        Dim ss As String, i As Integer
         i = GetSymIndex(f)
         If i > -1 Then f = SymsMath(1, i)
         Try
@@ -350,19 +350,7 @@ Partial Public Class FormNumber
             DispContant("错误的数据:" & n_)
             Exit Sub
         End Try
-        ss = f : r = f.Length : f = ""
-        ' Long expressions are cut into pieces of at most 80 characters joined with the line
-        ' continuation " _" before they go into the generated source. Each cut goes before the last
-        ' * / ^ ( ) or comma in the piece, so no name or number is split; without one the rest
-        ' stays on one line.
-        While r > 80
-            k = Mid(ss, 1, 80).LastIndexOfAny("*/^(),".ToCharArray())
-            If k < 1 Then Exit While
-            r -= k
-            f &= Mid(ss, 1, k) & " _" & vbCrLf
-            ss = Mid(ss, k + 1, r)
-        End While
-        f &= ss
+        f = SplitLongExpression(f)
         ss = "Public Function Main() as string"
         ss &= vbCrLf & "dim x as double=" & a0
         ' The generated loop emits i-1 values, applying x = f(x) after each, then one final value.

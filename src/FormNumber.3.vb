@@ -503,6 +503,21 @@ Partial Public Class FormNumber
             startLocation = index + 3
         Loop
     End Function
+    ''' <summary>
+    ''' Cuts an expression into pieces of at most 80 characters joined by " _" continuations for
+    ''' generated source. Each cut goes before the last * / ^ ( ) or comma in the piece, so no name
+    ''' or number is split; without one the rest stays on one line.
+    ''' </summary>
+    Private Function SplitLongExpression(ByVal f As String) As String
+        Dim ret As String = "", cut As Integer
+        While f.Length > 80
+            cut = Mid(f, 1, 80).LastIndexOfAny("*/^(),".ToCharArray())
+            If cut < 1 Then Exit While
+            ret &= Mid(f, 1, cut) & " _" & vbCrLf
+            f = Mid(f, cut + 1)
+        End While
+        Return ret & f
+    End Function
     Public Function RunCode(ByVal code As String) As String
         code = RunCall(code)
         code = code.Replace("--", "+")

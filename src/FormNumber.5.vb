@@ -185,17 +185,8 @@ Partial Public Class FormNumber
         ' The variable is renamed to x on word boundaries because the generated code declares
         ' only x.
         If x <> "x" Then f = RegReplace(f, "\b" + x + "\b", "x")
-        Dim fh As String, ifa As Integer = f.Length, cut As Integer
-        fh = f : f = ""
-        ' Splits the expression into pieces of at most 80 characters joined by " _"
-        ' continuations. Each cut goes before the last * / ^ ( ) or comma in the piece, so no name
-        ' or number is split; without one the rest stays on one line.
-        While ifa > 80
-            cut = Mid(fh, 1, 80).LastIndexOfAny("*/^(),".ToCharArray())
-            If cut < 1 Then Exit While
-            ifa -= cut : f += Mid(fh, 1, cut) + " _" + vbCrLf : fh = Mid(fh, cut + 1, ifa)
-        End While
-        f += fh
+        Dim fh As String
+        f = SplitLongExpression(f)
         fh = "Public Function Main() As String"
         fh += vbCrLf & "dim x as double"
         fh += vbCrLf & "dim h as double=" + h
