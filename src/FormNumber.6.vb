@@ -392,17 +392,7 @@ Partial Public Class FormNumber
             sFunction = RegReplace(sFunction, "\b" & ss(i) & "\b", ss(i) & "(sk1)")
 
         Next
-        ss(0) = sFunction
-        i = sFunction.Length
-        sFunction = ""
-        ' Splits into 80-character pieces joined by continuations; 170 characters become 80 + 80 +
-        ' 10.
-        While i > 80
-            i -= 80
-            sFunction &= Mid(ss(0), 1, 80) & " _" & vbCrLf
-            ss(0) = Mid(ss(0), 81, i)
-        End While
-        sFunction &= ss(0)
+        sFunction = SplitLongExpression(sFunction)
 
         f &= "dim sk1 as integer"
         f &= vbCrLf & "dim sk2 as string"
@@ -462,15 +452,7 @@ Partial Public Class FormNumber
                 sFunction = RegReplace(sFunction, "\b" & ss(i) & "\b", ss(i + n))
             Next
             f1 = sFunction
-            i = sFunction.Length
-            f = sFunction
-            sFunction = ""
-            While i > 80
-                sFunction &= Mid(f, 1, 80) & " _" & vbCrLf
-                i -= 80
-                f = Mid(f, 81, i)
-            End While
-            sFunction &= f
+            sFunction = SplitLongExpression(sFunction)
             f = "Function Main() As string"
             f &= vbCrLf & "Dim temp As Double=" & sFunction
             f &= vbCrLf & "Return temp.ToString" & vbCrLf & "End Function"

@@ -101,6 +101,11 @@ Public Class ExpressionTests
         Assert.Contains("[ 1.68098788158759 ]", Run("integralsimpson(exl,1,2)"))
         Run("exl ""ln(x)+acoth(x)""")
         Assert.Contains("[ 1.24245332489400 ]", Run("symvalue(exl,2)"))
+        ' symvalue and replace cut an expression over 80 characters between terms, not inside exp.
+        Run("exv ""10000+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+1""")
+        Assert.Contains("[ 10013.0000", Run("symvalue(exv,0)"))
+        Run("exr ""1+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+exp(x)+1""")
+        Assert.Contains("ans = ""14""", Run("replace(exr,x,0)"))
     End Sub
 
     <Fact>
