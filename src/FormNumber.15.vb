@@ -451,19 +451,18 @@ Partial Public Class FormNumber
                 For j = 0 To retn
                     ret(i, j) = K(m1, m2)
                     m2 = m2 + 1
-                    ' When a source row runs out, the rest of this destination row is left at
-                    ' zero. Copying resumes at the next destination row with the next source row
-                    ' and stops once the source rows are used up.
+                    ' When a source row runs out, copying goes on with the next source row and
+                    ' stops once the source rows are used up.
                     If m2 > n1 Then
-                        Exit For
+                        m1 = m1 + 1
+                        m2 = 0
+                        If m1 > km Then
+                            Exit For
+                        End If
                     End If
                 Next j
-                If m2 > n1 Then
-                    m1 = m1 + 1
-                    If m1 > km Then
-                        Exit For
-                    End If
-                    m2 = 0
+                If m1 > km Then
+                    Exit For
                 End If
             Next i
         End If
@@ -697,7 +696,7 @@ Partial Public Class FormNumber
     End Function
 
     ''' <summary>
-    ''' p-norm over all elements: (sum of x^Type)^(1/Type). Example: 3 and 4 with Type 2 give 5.
+    ''' p-norm over all elements: (sum of |x|^Type)^(1/Type). Example: 3 and 4 with Type 2 give 5.
     ''' </summary>
     Private Function norm(ByVal arry(,) As Double, ByVal m1 As Integer, ByVal Type As Short) As Double
         Dim i, j, n As Integer
@@ -708,7 +707,7 @@ Partial Public Class FormNumber
         norm = 0
         For i = 0 To m1
             For j = 0 To n
-                norm = norm + arry(i, j) ^ Type
+                norm = norm + Math.Abs(arry(i, j)) ^ Type
             Next j
         Next i
         norm = norm ^ (1.0# / Type)

@@ -12,6 +12,8 @@ Public Class CommandTests
         Assert.Matches("\[ 8\.0+ +1\.0+ +6\.0+\s+4\.0+ +9\.0+ +2\.0+ \]", Run("deleterow(mg,2)"))
         Run("mgr=[0.000015,1.2e20,2.5]")
         Assert.Contains("[ 0.00000000000000    1.2000000000E+20    2.00000000000000 ]", Run("int(mgr)"))
+        Run("mgd=[1,2,3;4,5,6]")
+        Assert.Matches("\[ 1\.0+ +2\.0+\s+3\.0+ +4\.0+\s+5\.0+ +6\.0+ \]", Run("disp2(mgd,3,2)"))
     End Sub
 
     <Fact>

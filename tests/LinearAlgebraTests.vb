@@ -55,6 +55,8 @@ Public Class LinearAlgebraTests
         Assert.Contains("只有方阵才能求行列式", Run("det(lmr)"))
         Run("lmz=[1,2,3;4,5,7]")
         Same({1}, Run("norm(lmr,lmz)"))
+        Run("lmn=[1,-2,-2]")
+        Same({5}, Run("norm(lmn,1)"))
     End Sub
 
     <Fact>
